@@ -38,9 +38,9 @@ Public Class Loader
         mnuLoad.Text = m_LoadText
         mnuClose.Text = m_CloseText
         mnuLoad.Enabled = False 'active wenn ein file gelesen wird
+        m_FileList = New ArrayList
         ' ".bmp" is only selected if SetItems has already filled the list.
         cmbFileTyp.SelectedItem = ".bmp"
-        m_FileList = New ArrayList
         ' Create the root node.
         Dim rootNode As New TreeNode(MyRootNode)
         TreeView1.Nodes.Add(rootNode)
@@ -263,6 +263,7 @@ Public Class Loader
 
     Private Sub cmbFileTyp_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFileTyp.SelectedValueChanged
         GetFiles()
+        SetControls()
     End Sub
 #End Region
 End Class

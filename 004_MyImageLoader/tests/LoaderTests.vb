@@ -1,0 +1,74 @@
+Imports System.IO
+Imports Xunit
+
+' The Loader as 002_GalsaTix uses it: mode set, SetItems, shown, a folder chosen, a type chosen,
+' the load menu clicked. Needs a display and MONO_IOMAP=all (the tree's root is "\").
+Public Class LoaderTests
+    Private ReadOnly m_Dir As String
+
+    Public Sub New()
+        m_Dir = Path.Combine(Path.GetTempPath(), "loader" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(m_Dir)
+        For Each name As String In {"a.jpg", "b.bmp", "c.txt"}
+            File.WriteAllText(Path.Combine(m_Dir, name), "x")
+        Next
+    End Sub
+
+    Private Sub SelectFolder(ByVal frm As Loader)
+        Dim node As TreeNode = frm.TreeView1.Nodes(0)
+        For Each part As String In m_Dir.Trim("/"c).Split("/"c)
+            node.Expand()
+            node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
+        Next
+        frm.TreeView1.SelectedNode = node
+    End Sub
+
+    <Fact>
+    Public Sub PhotoMode_ListsChosenTypeAndRaisesLoadFoto()
+        Dim frm As New Loader()
+        frm.m_LoadFoto = True
+        frm.SetItems()
+        Dim got As String = Nothing
+        AddHandler frm.LoadFoto, Sub(f) got = f
+        frm.Show()
+        SelectFolder(frm)
+        frm.cmbFileTyp.SelectedItem = ".jpg"
+        Assert.Equal({"a.jpg"}, frm.lstFiles.Items.Cast(Of String)())
+        frm.mnuLoad.PerformClick()
+        Assert.Equal(Path.Combine(m_Dir, "a.jpg"), got)
+        Assert.False(frm.IsDisposed)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub BitmapMode_FirstLoadListsFolderAndLoadBitmapCloses()
+        Loader.MyPfad = m_Dir & "/"
+        Dim frm As New Loader()
+        frm.m_LoadBitmap = True
+        frm.SetItems()
+        Dim listed As String() = Nothing
+        Dim got As String = Nothing
+        AddHandler frm.Load, Sub() listed = frm.lstFiles.Items.Cast(Of String)().ToArray()
+        AddHandler frm.LoadBitmap, Sub(f) got = f
+        frm.Show()
+        Assert.Equal({"b.bmp"}, listed)
+        SelectFolder(frm)
+        frm.mnuLoad.PerformClick()
+        Assert.Equal(Path.Combine(m_Dir, "b.bmp"), got)
+        Assert.True(frm.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingType_ToNoMatchingFile_DisablesLoad()
+        Dim frm As New Loader()
+        frm.m_LoadFoto = True
+        frm.SetItems()
+        frm.Show()
+        SelectFolder(frm)
+        Assert.True(frm.mnuLoad.Enabled)
+        frm.cmbFileTyp.SelectedItem = ".tif"
+        Assert.Empty(frm.lstFiles.Items)
+        Assert.False(frm.mnuLoad.Enabled)
+        frm.Close()
+    End Sub
+End Class
