@@ -11,6 +11,7 @@ fi
 runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 mono "$runner" */tests/bin/Debug/net48/*.Tests.dll -parallel none -noshadow | tee test.log
 rc=${PIPESTATUS[0]}
-awk '/Total: [0-9]+, Errors:/ { gsub(",", ""); t += $3; e += $5; f += $7; s += $9 }
+awk '/Total: *[0-9]+, Errors:/ { x = substr($0, index($0, "Total:")); gsub(/[^0-9.]+/, " ", x)
+                                split(x, n, " "); t += n[1]; e += n[2]; f += n[3]; s += n[4] }
      END { printf "%d passed, %d failed\n", t - e - f - s, f + e }' test.log
-[ "$rc" -eq 0 ] && ! grep -q "Total: 0," test.log
+[ "$rc" -eq 0 ] && ! grep -Eq "Total: +0," test.log

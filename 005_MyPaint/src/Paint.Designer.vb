@@ -114,6 +114,7 @@ Partial Class Paint
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton9)
         Me.ToolBar1.ImageList = Me.ImageList1
         Me.ToolBar1.Name = "ToolBar1"
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ToolBarButton1
         '
@@ -317,9 +318,9 @@ Partial Class Paint
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
         Me.ClientSize = New System.Drawing.Size(240, 294)
+        Me.Controls.Add(Me.ToolBar1)
         Me.Controls.Add(Me.drawWindow)
         Me.Controls.Add(Me.Panel1)
-        Me.Controls.Add(Me.ToolBar1)
         Me.KeyPreview = True
         Me.Location = New System.Drawing.Point(0, 0)
         Me.Name = "Paint"

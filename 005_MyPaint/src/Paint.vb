@@ -338,7 +338,7 @@ Public Class Paint
         ' for the Save menu item.
         Me.MyFile = AString
         Try
-            bmp = New Bitmap(Me.MyFile)
+            bmp = New Bitmap(Me.MyFile.Replace("\", "/"))
             g = Graphics.FromImage(bmp)
             drawWindow.Image = bmp
             ' The loaded bitmap replaces bmp and g, so later strokes and saves use it.
@@ -363,14 +363,15 @@ Public Class Paint
         If AFileName = String.Empty Then Exit Sub
         ' MyPfad is concatenated directly with the name, so it must end with a path separator. For
         ' example, "\Skizzen\" and "a" give "\Skizzen\a.bmp".
+        ' GDI+ ignores MONO_IOMAP, so its paths take "/", which Windows reads as well.
         If System.IO.File.Exists(Me.MyPfad & AFileName & ".bmp") = False Then
-            bmp.Save(Me.MyPfad & AFileName & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+            bmp.Save((Me.MyPfad & AFileName & ".bmp").Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
             m_saved = False
         Else
 
             Dim result As DialogResult = MessageBox.Show(message, Me.Caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
             If result = DialogResult.Yes Then
-                bmp.Save(Me.MyPfad & AFileName & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+                bmp.Save((Me.MyPfad & AFileName & ".bmp").Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
                 m_saved = False
             Else
                 ' Declining the overwrite reopens the name dialog. That dialog calls back into
@@ -631,7 +632,7 @@ Public Class Paint
         ' This parses as (MyFile = String.Empty) = False, so the branch runs only when a file name
         ' is set. MyFile is used as a complete path; MyPfad and ".bmp" are not added here.
         If Me.MyFile = String.Empty = False Then
-            bmp.Save(Me.MyFile, System.Drawing.Imaging.ImageFormat.Bmp)
+            bmp.Save(Me.MyFile.Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
             m_saved = False
         Else
             MessageBox.Show("Es wurde noch kein Dateiname angegeben", Me.Caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
@@ -654,6 +655,7 @@ Public Class Paint
     Private Sub cmuItemNew_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmuItemNew.Click
         ' Alte Zeichnung löschen...
         g.Clear(drawWindow.BackColor)
+        Me.MyFile = String.Empty
         drawWindow.Image = bmp
     End Sub
 
