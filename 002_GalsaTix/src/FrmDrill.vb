@@ -198,6 +198,7 @@ Public Class FrmDrill
         End If
     End Sub
     Private Sub lstBohrung_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstBohrung.SelectedIndexChanged
+        clsGlobals.DrillFolder = CStr(Me.lstBohrung.SelectedItem)
         Me.lblBohrung.Text = clsGlobals.ProjektFolder + " / " + Me.lstBohrung.SelectedItem
     End Sub
 

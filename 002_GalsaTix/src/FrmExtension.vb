@@ -267,7 +267,7 @@ Public Class FrmExtension
 
             ' The record number shown in the prompt is one-based.
             Msg = m_xmlressources.m_A_Row("Msg4") + " " + (m_intBorhole + 1).ToString + " " + m_xmlressources.m_A_Row("Msg5")
-            DialogResult = MessageBox.Show(Msg, MsgCaption, Buttons, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+            DialogResult = MessageBox.Show(Msg, MsgCaption, CType(Buttons, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
             If DialogResult = System.Windows.Forms.DialogResult.Yes Then
 
@@ -296,7 +296,7 @@ Public Class FrmExtension
         If m_ActivePanel = 2 Then
 
             Msg = m_xmlressources.m_A_Row("Msg4") + " " + (m_intBackfilling + 1).ToString + " " + m_xmlressources.m_A_Row("Msg5")
-            DialogResult = MessageBox.Show(Msg, MsgCaption, Buttons, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+            DialogResult = MessageBox.Show(Msg, MsgCaption, CType(Buttons, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
             If DialogResult = System.Windows.Forms.DialogResult.Yes Then
                 If m_Bohrung.m_Backfillings.GetCount > 0 Then
@@ -319,7 +319,7 @@ Public Class FrmExtension
         If m_ActivePanel = 3 Then
 
             Msg = m_xmlressources.m_A_Row("Msg4") + " " + (m_intInstallation + 1).ToString + " " + m_xmlressources.m_A_Row("Msg5")
-            DialogResult = MessageBox.Show(Msg, MsgCaption, Buttons, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+            DialogResult = MessageBox.Show(Msg, MsgCaption, CType(Buttons, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
             If DialogResult = System.Windows.Forms.DialogResult.Yes Then
                 If m_Bohrung.m_Installations.GetCount > 0 Then

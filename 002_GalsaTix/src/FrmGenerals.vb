@@ -835,6 +835,61 @@ Public Class FrmGenerals
         ' PgbSat.Maximum is 12, and ProgressBar rejects values outside 0 to 12 with an exception.
         PgbSat.Value = CInt(gpsdaten.AnzahlSatelliten)
     End Sub
+    ''' <summary>
+    ''' NMEA parser, run on the UI thread for each line read. From the last $GPRMC line (UTC time,
+    ''' status, position, speed in knots, course, date ddmmyy) and $GPGGA line (position,
+    ''' satellites, altitude) it fills gpsdaten, m_Date and m_speed, then sets the clock data and
+    ''' the display.
+    ''' </summary>
+    Private Sub DatenExtrahieren()
+        Dim rmc() As String = RMCZeile.Split(","c)
+        Dim gga() As String = GGAZeile.Split(","c)
+        If rmc.Length > 9 Then
+            gpsdaten.DatenGueltig = (rmc(2) = "A")
+            m_speed = Val(rmc(7))
+            gpsdaten.Richtung = Val(rmc(8))
+            If rmc(1).Length >= 6 And rmc(9).Length = 6 Then
+                m_Date = New Date(2000 + CInt(rmc(9).Substring(4, 2)), CInt(rmc(9).Substring(2, 2)), CInt(rmc(9).Substring(0, 2)), _
+                    CInt(rmc(1).Substring(0, 2)), CInt(rmc(1).Substring(2, 2)), CInt(rmc(1).Substring(4, 2)), DateTimeKind.Utc)
+            End If
+            Position(rmc(3), rmc(4), rmc(5), rmc(6))
+        End If
+        If gga.Length > 9 Then
+            Position(gga(2), gga(3), gga(4), gga(5))
+            gpsdaten.AnzahlSatelliten = CInt(Val(gga(7)))
+            hoehe = Val(gga(9))
+            gpsdaten.Position_Hoehe = hoehe
+        End If
+        gpsdaten.Position_Breite = m_brt
+        gpsdaten.Position_Laenge = m_lng
+        btnSystime.Enabled = gpsdaten.DatenGueltig
+        setTime(RMCZeile)
+        ShowDaten()
+    End Sub
+
+    ''' <summary>
+    ''' NMEA latitude ddmm.mmmm and longitude dddmm.mmmm with their hemispheres, as degrees,
+    ''' minutes and seconds; empty fields (no fix) give empty positions.
+    ''' </summary>
+    Private Sub Position(ByVal lat As String, ByVal ns As String, ByVal lon As String, ByVal ew As String)
+        Dim b As Double = Val(lat)
+        Dim l As Double = Val(lon)
+        m_brt_grad = CInt(Int(b / 100))
+        m_brt_min = CInt(Int(b - m_brt_grad * 100))
+        m_brt_sec = CInt(Int((b - m_brt_grad * 100 - m_brt_min) * 60))
+        m_brt_richtung = ns
+        m_lng_grad = CInt(Int(l / 100))
+        m_lng_min = CInt(Int(l - m_lng_grad * 100))
+        m_lng_sec = CInt(Int((l - m_lng_grad * 100 - m_lng_min) * 60))
+        m_lng_richtung = ew
+        If lat = "" Or lon = "" Then
+            m_brt = ""
+            m_lng = ""
+        Else
+            m_brt = String.Format("{0}° {1}' {2}"" {3}", m_brt_grad, m_brt_min, m_brt_sec, m_brt_richtung)
+            m_lng = String.Format("{0}° {1}' {2}"" {3}", m_lng_grad, m_lng_min, m_lng_sec, m_lng_richtung)
+        End If
+    End Sub
     Private Sub schreibeDaten()
 
     End Sub

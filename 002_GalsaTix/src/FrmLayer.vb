@@ -231,7 +231,7 @@ Public Class FrmLayer
         ' 4 is the numeric value of MessageBoxButtons.YesNo.
         Dim YesNo As Integer = 4
 
-        result = MessageBox.Show(msgkill, MsgCaption, YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+        result = MessageBox.Show(msgkill, MsgCaption, CType(YesNo, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
         If result = DialogResult.Yes Then
             If m_Bohrung.m_Layers.GetCount > 0 Then

@@ -209,7 +209,7 @@ Public Class FrmSample
     Private Sub btnSampleKill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSampleKill.Click
         Dim Message As String = m_xmlressources.m_S_Row("Msg2") + " " + (m_ActiveSample + 1).ToString + " " + m_xmlressources.m_S_Row("Msg5")
         Dim aMbutton As Int32 = Windows.Forms.MessageBoxButtons.YesNo
-        Dim MB As Windows.Forms.DialogResult = MessageBox.Show(Message, MsgCaption, aMbutton, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+        Dim MB As Windows.Forms.DialogResult = MessageBox.Show(Message, MsgCaption, CType(aMbutton, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
         If MB = DialogResult.Yes Then
             If m_Bohrung.m_Samples.GetCount > 0 Then

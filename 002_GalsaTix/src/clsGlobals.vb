@@ -121,7 +121,7 @@ Public Class clsGlobals
     Public Sub New()
         ' Ends with a backslash, so file names are appended directly; the other folder fields do
         ' not, so paths insert "\".
-        SysFolder() = Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase) & "\Ressourcen\"
+        SysFolder() = Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location) & "\Ressourcen\"
 
         'Aufruf ReadPgmSettings
         readPgmSettings()
@@ -171,8 +171,8 @@ Public Class clsGlobals
             End If
 
         Catch ex As Exception
-            ' Needs m_xmlressources, which only initClass assigns.
-            InfoBox("Fehler beim Lesen der Ressourcen" + m_xmlressources.m_G_Row("Msg6"))
+            ' Runs from the constructor, before initClass hands over the resource texts.
+            InfoBox("Fehler beim Lesen der Ressourcen")
         End Try
     End Sub
 
@@ -206,7 +206,7 @@ Public Class clsGlobals
 
             End If
         Catch ex As Exception
-            InfoBox(m_xmlressources.m_G_Row("MsgErr"))
+            InfoBox("Fehler beim Anlegen der Verzeichnisse")
         End Try
     End Sub
 
@@ -264,7 +264,7 @@ Public Class clsGlobals
         Dim msg As String = m_xmlressources.m_G_Row("MsgPrj") & " " & ProjektFolder & " " & m_xmlressources.m_G_Row("Msg1")
         Dim cap As String = m_xmlressources.m_C_Row("MsgCaption")
         Dim buttons As Integer = MessageBoxButtons.YesNo
-        Dim response As DialogResult = MessageBox.Show(msg, cap, buttons, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+        Dim response As DialogResult = MessageBox.Show(msg, cap, CType(buttons, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
         If response = DialogResult.Yes Then
             Try
@@ -288,7 +288,7 @@ Public Class clsGlobals
             Dim msg As String = m_xmlressources.m_G_Row("MsgDrill") & " " & DrillFolder & " " & m_xmlressources.m_G_Row("Msg5") & " " & m_xmlressources.m_G_Row("Msg1")
             Dim cap As String = m_xmlressources.m_C_Row("MsgCaption")
             Dim buttons As Integer = MessageBoxButtons.YesNo
-            Dim response As DialogResult = MessageBox.Show(msg, cap, buttons, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+            Dim response As DialogResult = MessageBox.Show(msg, cap, CType(buttons, MessageBoxButtons), MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
             If response = DialogResult.Yes Then
                 Try
