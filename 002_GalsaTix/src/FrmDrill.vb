@@ -198,7 +198,6 @@ Public Class FrmDrill
         End If
     End Sub
     Private Sub lstBohrung_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstBohrung.SelectedIndexChanged
-        clsGlobals.DrillFolder = CStr(Me.lstBohrung.SelectedItem)
         Me.lblBohrung.Text = clsGlobals.ProjektFolder + " / " + Me.lstBohrung.SelectedItem
     End Sub
 
@@ -239,10 +238,12 @@ Public Class FrmDrill
     End Sub
 
     Private Sub mnuIDupl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIClone.Click
+        clsGlobals.DrillFolder = CStr(Me.lstBohrung.SelectedItem)
         m_globals.CloneLocation(Me)
     End Sub
 
     Private Sub mnuIRename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIRename.Click
+        clsGlobals.DrillFolder = CStr(Me.lstBohrung.SelectedItem)
         m_globals.RenameLocation(Me)
     End Sub
 
