@@ -3,7 +3,7 @@
 # mono. Needs a display (DISPLAY, e.g. Xvfb). Ends with the line "N passed, N failed".
 set -u
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=de_DE.UTF-8
 if ! dotnet build suite.sln -nologo -v q; then
     echo "0 passed, 1 failed"
     exit 1

@@ -5,16 +5,6 @@ Imports Xunit
 ' "Schließen". Needs a display and MONO_IOMAP=all (the tree's root is "\").
 Public Class frmPathTests
 
-    Private Shared Function Walk(ByVal frm As frmPath, ByVal folder As String) As TreeNode
-        Dim node As TreeNode = frm.TreeView1.Nodes(0)
-        For Each part As String In folder.Trim("/"c).Split("/"c)
-            node.Expand()
-            node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
-        Next
-        frm.TreeView1.SelectedNode = node
-        Return node
-    End Function
-
     <Fact>
     Public Sub Uebernehmen_RaisesGetPathWithSelectedFolderAndCloses()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "mypath" & Guid.NewGuid().ToString("N"), "Daten")
@@ -23,7 +13,7 @@ Public Class frmPathTests
         Dim got As String = Nothing
         AddHandler frm.GetPath, Sub(p) got = p
         frm.Show()
-        Walk(frm, dir)
+        SelectFolder(frm.TreeView1, dir)
         Assert.True(frm.mnuGetPath.Enabled)
         frm.mnuGetPath.PerformClick()
         Assert.Equal(dir.Replace("/", "\"), got)

@@ -14,15 +14,6 @@ Public Class LoaderTests
         Next
     End Sub
 
-    Private Sub SelectFolder(ByVal frm As Loader)
-        Dim node As TreeNode = frm.TreeView1.Nodes(0)
-        For Each part As String In m_Dir.Trim("/"c).Split("/"c)
-            node.Expand()
-            node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
-        Next
-        frm.TreeView1.SelectedNode = node
-    End Sub
-
     <Fact>
     Public Sub PhotoMode_ListsChosenTypeAndRaisesLoadFoto()
         Dim frm As New Loader()
@@ -31,7 +22,7 @@ Public Class LoaderTests
         Dim got As String = Nothing
         AddHandler frm.LoadFoto, Sub(f) got = f
         frm.Show()
-        SelectFolder(frm)
+        SelectFolder(frm.TreeView1, m_Dir)
         frm.cmbFileTyp.SelectedItem = ".jpg"
         Assert.Equal({"a.jpg"}, frm.lstFiles.Items.Cast(Of String)())
         frm.mnuLoad.PerformClick()
@@ -52,7 +43,7 @@ Public Class LoaderTests
         AddHandler frm.LoadBitmap, Sub(f) got = f
         frm.Show()
         Assert.Equal({"b.bmp"}, listed)
-        SelectFolder(frm)
+        SelectFolder(frm.TreeView1, m_Dir)
         frm.mnuLoad.PerformClick()
         Assert.Equal(Path.Combine(m_Dir, "b.bmp"), got)
         Assert.True(frm.IsDisposed)
@@ -64,7 +55,7 @@ Public Class LoaderTests
         frm.m_LoadFoto = True
         frm.SetItems()
         frm.Show()
-        SelectFolder(frm)
+        SelectFolder(frm.TreeView1, m_Dir)
         Assert.True(frm.mnuLoad.Enabled)
         frm.cmbFileTyp.SelectedItem = ".tif"
         Assert.Empty(frm.lstFiles.Items)

@@ -127,12 +127,7 @@ Public Class PaintTests
         p.cmuItemLoad.PerformClick()
         Dim loader As MyImageLoader.Loader = p.TreeView_Load
         Assert.True(loader.m_LoadBitmap)
-        Dim node As TreeNode = loader.TreeView1.Nodes(0)
-        For Each part As String In m_Dir.Trim("/"c).Split("/"c)
-            node.Expand()
-            node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
-        Next
-        loader.TreeView1.SelectedNode = node
+        SelectFolder(loader.TreeView1, m_Dir)
         loader.mnuLoad.PerformClick()
         Assert.True(loader.IsDisposed)
         Assert.Equal(file, p.MyFile)
