@@ -358,7 +358,8 @@ Public Class FrmExtension
         Dim installation As clsInstallation
         Dim instid As Integer
 
-        If m_Bohrung.m_Borholes.GetCount > 0 Then
+        If (m_ActivePanel = 1 And m_Bohrung.m_Borholes.GetCount > 0) Or (m_ActivePanel = 2 And m_Bohrung.m_Backfillings.GetCount > 0) _
+            Or (m_ActivePanel = 3 And m_Bohrung.m_Installations.GetCount > 0) Then
             If Not CheckDataFromForm() Then Exit Sub
             GetDataFromForm()
         End If
@@ -1336,6 +1337,76 @@ Public Class FrmExtension
 
     Private Sub Message(ByVal AMessage As String)
         MessageBox.Show(AMessage, MsgCaption, 0, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+    End Sub
+
+    ' Cut, copy, paste and delete of the context menu act on the focused text box of a panel,
+    ' through the copy buffer in clsGlobals.
+    Private Sub MenuItemAusschneiden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
+        Dim aCont As Control
+        Dim aControl As Control
+
+        For Each aCont In Me.Controls
+            If TypeOf aCont Is Panel Then
+                For Each aControl In aCont.Controls
+                    If TypeOf aControl Is TextBox Then
+                        If aControl.Focused Then
+                            ' Uses the copy buffer in clsGlobals, not the system clipboard.
+                            clsGlobals.SetStringCopy(aControl.Text)
+                            aControl.Text = String.Empty
+                        End If
+                    End If
+                Next
+            End If
+        Next
+    End Sub
+    Private Sub MenuItemKopieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
+        Dim aCont As Control
+        Dim aControl As Control
+
+        For Each aCont In Me.Controls
+            If TypeOf aCont Is Panel Then
+                For Each aControl In aCont.Controls
+                    If TypeOf aControl Is TextBox Then
+                        If aControl.Focused Then
+                            ' Copy leaves the text box unchanged; cut above also clears it.
+                            clsGlobals.SetStringCopy(aControl.Text)
+                        End If
+                    End If
+                Next
+            End If
+        Next
+    End Sub
+    Private Sub MenuItemEinfuegen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
+        Dim aCont As Control
+        Dim aControl As Control
+
+        For Each aCont In Me.Controls
+            If TypeOf aCont Is Panel Then
+                For Each aControl In aCont.Controls
+                    If TypeOf aControl Is TextBox Then
+                        If aControl.Focused Then
+                            aControl.Text = clsGlobals.GetStringCopy()
+                        End If
+                    End If
+                Next
+            End If
+        Next
+    End Sub
+    Private Sub MenuItemLoeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
+        Dim aCont As Control
+        Dim aControl As Control
+
+        For Each aCont In Me.Controls
+            If TypeOf aCont Is Panel Then
+                For Each aControl In aCont.Controls
+                    If TypeOf aControl Is TextBox Then
+                        If aControl.Focused Then
+                            aControl.Text = String.Empty
+                        End If
+                    End If
+                Next
+            End If
+        Next
     End Sub
 
 End Class

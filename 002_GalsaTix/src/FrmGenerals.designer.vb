@@ -73,8 +73,8 @@ Partial Class FrmGenerals
         Me.txtBemerkung = New System.Windows.Forms.TextBox
         Me.txtAufsicht = New System.Windows.Forms.TextBox
         Me.txtProjekt = New System.Windows.Forms.TextBox
-        Me.pickerTo = New System.Windows.Forms.DateTimePicker
         Me.pickerFrom = New System.Windows.Forms.DateTimePicker
+        Me.pickerTo = New System.Windows.Forms.DateTimePicker
         Me.lblBohrung = New System.Windows.Forms.Label
         Me.Panel4 = New System.Windows.Forms.Panel
         Me.PgbSat = New System.Windows.Forms.ProgressBar

@@ -311,8 +311,8 @@ Public Class FrmGenerals
                     txtBohrungsName.Text = CStr(.m_generals.Item(2))
                     txtObjekt.Text = CStr(.m_generals.Item(3))
                     txtOrt.Text = CStr(.m_generals.Item(4))
-                    txtYKoord.Text = CStr(.m_generals.Item(5))
-                    txtXKoord.Text = CStr(.m_generals.Item(6))
+                    txtXKoord.Text = CStr(.m_generals.Item(5))
+                    txtYKoord.Text = CStr(.m_generals.Item(6))
                     txtZKoord.Text = CStr(.m_generals.Item(7))
                     txtTimeUTC.Text = CStr(.m_generals.Item(8))
                     txtAuftraggeber.Text = CStr(.m_generals.Item(9))
@@ -381,12 +381,12 @@ Public Class FrmGenerals
         WriteWb(m_WbDrillName, txtBohrungsName.Text, m_WbDrillName.m_arrDrillName, m_wbname, m_wbTag)
         m_wbname = "Objekt"
         WriteWb(m_WbObjekt, txtObjekt.Text, m_WbObjekt.m_arrObjekt, m_wbname, m_wbTag)
-        m_wbname = "Location"
+        m_wbname = "Ort"
         WriteWb(m_WbLocation, txtOrt.Text, m_WbLocation.m_arrLocation, m_wbname, m_wbTag)
         m_wbname = "Auftraggeber"
         WriteWb(m_WbPrincipal, txtAuftraggeber.Text, m_WbPrincipal.m_arrPrincipal, m_wbname, m_wbTag)
-        m_wbname = "DrillCompany"
-        WriteWb(m_WbDrillCompany, txtBohrFirma.Text, m_WbDrillCompany.m_arrDrillName, m_wbname, m_wbTag)
+        m_wbname = "Firma"
+        WriteWb(m_WbDrillCompany, txtBohrFirma.Text, m_WbDrillCompany.m_arrDrillCompanay, m_wbname, m_wbTag)
         m_wbname = "Users"
         WriteWb(m_WbUser, txtBearbeiter.Text, m_WbUser.m_arrUsers, m_wbname, m_wbTag)
         m_wbname = "Projekt"
@@ -541,7 +541,7 @@ Public Class FrmGenerals
         MakeWB(m_WbObjekt, txtObjekt, m_WbObjekt.m_arrObjekt)
     End Sub
     Private Sub btnWbOrt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWbOrt.Click
-        m_wbname = "Location"
+        m_wbname = "Ort"
         MakeWB(m_WbLocation, txtOrt, m_WbLocation.m_arrLocation)
     End Sub
     Private Sub btnWbAuftraggeber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWbAuftraggeber.Click
@@ -549,7 +549,7 @@ Public Class FrmGenerals
         MakeWB(m_WbPrincipal, txtAuftraggeber, m_WbPrincipal.m_arrPrincipal)
     End Sub
     Private Sub btnWbBohrFirma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWbBohrFirma.Click
-        m_wbname = "DrillCompany"
+        m_wbname = "Firma"
         MakeWB(m_WbDrillCompany, txtBohrFirma, m_WbDrillCompany.m_arrDrillCompanay)
     End Sub
     Private Sub btnWbBearbeiter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWbBearbeiter.Click
@@ -570,7 +570,7 @@ Public Class FrmGenerals
         WriteWb(AWb, ATextBox.Text, AArrayList, m_wbname, m_wbTag)
         m_search.m_WbGenerals = True
         m_search.BA(1) = True
-        m_search.InitForm(AWb, "Dummi")
+        m_search.InitForm(AWb, m_wbname)
         m_search.Init_Form_Generals(Me, ATextBox, AArrayList)
         AWb.GetTableItemsValue(AArrayList)
         m_search.Show()

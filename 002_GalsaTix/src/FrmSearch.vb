@@ -129,9 +129,11 @@ Public Class FrmSearch
         m_Textbox_1 = ATextbox
         m_ArrayList = AList
 
-        m_WB.FillControlFromArraylist(m_ArrayList, Me.lstSearch)
         Me.Navigate(1)
+        ' setControls checks rbKlartext, whose handler refills the list from the coded entries;
+        ' the word list is put in after it.
         Me.setControls()
+        m_WB.FillControlFromArraylist(m_ArrayList, Me.lstSearch)
 
     End Sub 'Init_Form_Generals
 
@@ -222,6 +224,7 @@ Public Class FrmSearch
 
         Me.Enabled = False
         m_WbGenerals = False
+        BA.SetAll(False)
         ' Hidden rather than closed, so the caller keeps the instance and reads the text boxes
         ' afterwards.
         Me.Hide()
@@ -430,6 +433,8 @@ Public Class FrmSearch
         ' The same index goes to the backing list, so lstSearch and m_ArrayList stay aligned
         ' position for position; Init_Form_Generals filled one from the other.
         m_WB.DelValue(m_ArrayList, idx)
+        ' Kill serves the general word lists, whose name InitForm received.
+        m_WB.WriteDictionary(m_XmlWb, "Value", m_ArrayList)
         ' Deleting index 3 selects 2; deleting index 0 sets -1, which leaves nothing selected.
         Me.lstSearch.SelectedIndex = idx - 1
 
