@@ -70,6 +70,18 @@ Public Class Program
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Opens project P1 (made by New) and a new drilling in it; returns its general data form.</summary>
+    Public Function OpenNewDrilling(ByVal name As String) As FrmGenerals
+        Main.m_Projekt.lstProjekt.SelectedItem = "P1"
+        Main.m_Projekt.btnFrmNext.PerformClick()
+        Dim drill As FrmDrill = OpenForm(Of FrmDrill)()
+        drill.btnLocationAdd.PerformClick()
+        Enter(name)
+        drill.lstBohrung.SelectedItem = name
+        drill.btnFrmNext.PerformClick()
+        Return OpenForm(Of FrmGenerals)()
+    End Function
+
     Public Sub Quit()
         m_Timer.Stop()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
