@@ -57,4 +57,63 @@ Public Class DrillingTests
         Assert.DoesNotContain(place, File.ReadAllText(Path.Combine(Program.SysFolder, "Ort.xml")))
         p.Quit()
     End Sub
+
+    Private Shared Function Saved(ByVal p As Program, ByVal tag As String) As List(Of String)
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(Path.Combine(p.Root, "P1", "B1", "B1.xml"))
+        Return doc.GetElementsByTagName(tag).Cast(Of Xml.XmlNode)().Select(Function(n) n.InnerText).ToList()
+    End Function
+
+    <Fact>
+    Public Sub Layers_AddLookUpsCloneCorrectBrowseDeleteAndSave()
+        Dim p As New Program("P1")
+        p.OpenNewDrilling("B1").btnFrmNext.PerformClick()
+        Dim layer As FrmLayer = Program.OpenForm(Of FrmLayer)()
+        layer.btnBohrlochAdd.PerformClick()
+        layer.txtDepthFrom.Text = "0,00"
+        layer.txtDephTo.Text = "1,20"
+        Program.Pick(layer.btnPetBeg, "Sand")
+        Program.Pick(layer.btnPetBeg, "Kies")
+        Program.Pick(layer.btnGenese, "fluviatil")
+        Program.Pick(layer.btnStrat, "Holozän")
+        Program.Pick(layer.btnFarbe, "braun")
+        layer.MenuItem2.PerformClick()
+        Program.Pick(layer.btnZusatz, "schwach")
+        Program.Pick(layer.btnBohrgut, "Kern")
+        Program.Pick(layer.btnBohrvorgang, "Rammkernbohrung")
+        Program.Pick(layer.btnGruppe, "enggestufte Sande")
+        Program.Pick(layer.btnKalk, "kalkfrei")
+        Assert.Equal({"S,G", "f", "qh", "br", "s", "K", "RK", "SE", "k0"}, {layer.txtPETRO.Text, layer.txtUEBLBENN.Text,
+            layer.txtGEOBENN.Text, layer.txtFARBE.Text, layer.txtZUSATZ.Text, layer.txtBOHRGUT.Text, layer.txtBOHRVRG.Text,
+            layer.txtGRUPPE.Text, layer.txtKALK.Text})
+
+        layer.MenuItem1.PerformClick()
+        layer.btnClone.PerformClick()
+        Assert.Equal("0,00", layer.txtDepthFrom.Text)
+        Assert.Equal("S,G", layer.txtPETRO.Text)
+        layer.txtDepthFrom.Text = "1,20"
+        layer.txtDephTo.Text = "2,50"
+        Assert.True(layer.txtPETRO.ReadOnly)
+        layer.btnKorrektur.PerformClick()
+        Assert.False(layer.txtPETRO.ReadOnly)
+        layer.txtPETRO.Text = "U"
+        layer.btnBohrlochAdd.PerformClick()
+        Assert.Equal("2,50", layer.txtDepthFrom.Text)
+        layer.txtDephTo.Text = "3,00"
+        layer.txtPETRO.Text = "T"
+        layer.btnBohrlochFirst.PerformClick()
+        Assert.Equal("S,G", layer.txtPETRO.Text)
+        layer.btnBohrlochLast.PerformClick()
+        Assert.Equal("T", layer.txtPETRO.Text)
+        p.Answer(DialogResult.Yes)
+        layer.btnBohrlochKill.PerformClick()
+        Assert.Equal("U", layer.txtPETRO.Text)
+
+        layer.btnFrmPrev.PerformClick()
+        Assert.Empty(p.Messages.Skip(1))
+        Assert.Equal(2, Saved(p, "Layer").Count)
+        Assert.StartsWith("0,001,20S,G", Saved(p, "Layer")(0))
+        Assert.StartsWith("1,202,50U", Saved(p, "Layer")(1))
+        p.Quit()
+    End Sub
 End Class

@@ -82,6 +82,14 @@ Public Class Program
         Return OpenForm(Of FrmGenerals)()
     End Function
 
+    ''' <summary>Opens a look-up through its "?" button and takes the given entry.</summary>
+    Public Shared Sub Pick(ByVal button As Button, ByVal entry As String)
+        button.PerformClick()
+        Dim search As FrmSearch = OpenForm(Of FrmSearch)()
+        search.lstSearch.SelectedItem = entry
+        search.btnAdd.PerformClick()
+    End Sub
+
     Public Sub Quit()
         m_Timer.Stop()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
