@@ -116,4 +116,135 @@ Public Class DrillingTests
         Assert.StartsWith("1,202,50U", Saved(p, "Layer")(1))
         p.Quit()
     End Sub
+
+    <Fact>
+    Public Sub Samples_TypedIdLookUpsCloneBrowseDeleteAndSave()
+        Dim p As New Program("P1")
+        p.OpenNewDrilling("B1").btnFrmNext.PerformClick()
+        Dim layer As FrmLayer = Program.OpenForm(Of FrmLayer)()
+        layer.btnFrmNext.PerformClick()
+        Dim sample As FrmSample = Program.OpenForm(Of FrmSample)()
+        sample.btnSampleAdd.PerformClick()
+        Assert.False(sample.txtID.ReadOnly)
+        sample.txtID.Text = "P-0815"
+        sample.txtINVZBEG.Text = "0,50"
+        sample.txtINVZEND.Text = "0,80"
+        Program.Pick(sample.btnPART, "Kernprobe")
+        Program.Pick(sample.btnPMat, "Glas")
+        sample.mnuItemT2.PerformClick()
+        Program.Pick(sample.btnPUNTER, "Wassergehalt")
+        Assert.Equal({"Kernprobe", "Glas", "Wassergehalt"}, {sample.txtPART.Text, sample.txtPMat.Text, sample.txtPUNTER.Text})
+
+        sample.mnuItemT1.PerformClick()
+        sample.btnClone.PerformClick()
+        Assert.Equal("Kernprobe", sample.txtPART.Text)
+        sample.txtID.Text = "P-0816"
+        sample.txtINVZBEG.Text = "1,00"
+        sample.txtINVZEND.Text = "1,20"
+        sample.btnSampleAdd.PerformClick()
+        sample.txtINVZBEG.Text = "2,00"
+        sample.txtINVZEND.Text = "2,20"
+        Program.Pick(sample.btnPART, "Wasserprobe")
+        Program.Pick(sample.btnPMat, "Eimer")
+        sample.btnSampleFirst.PerformClick()
+        Assert.Equal("P-0815", sample.txtID.Text)
+        sample.btnSampleLast.PerformClick()
+        p.Answer(DialogResult.Yes)
+        sample.btnSampleKill.PerformClick()
+        Assert.Equal("P-0816", sample.txtID.Text)
+
+        sample.btnFrmPrev.PerformClick()
+        Dim rows As List(Of String) = Saved(p, "Sample")
+        Assert.Equal(2, rows.Count)
+        Assert.StartsWith("P-0815", rows(0))
+        Assert.Contains("KPGWG", rows(0))
+        Assert.StartsWith("P-0816", rows(1))
+        p.Quit()
+    End Sub
+
+    Private Shared Function OpenExtension(ByVal p As Program) As FrmExtension
+        p.OpenNewDrilling("B1").btnFrmNext.PerformClick()
+        Program.OpenForm(Of FrmLayer)().btnFrmNext.PerformClick()
+        Program.OpenForm(Of FrmSample)().btnFrmNext.PerformClick()
+        Return Program.OpenForm(Of FrmExtension)()
+    End Function
+
+    <Fact>
+    Public Sub Extension_BackfillCasingBorehole_LookUpsCloneCorrectBrowseDeleteAndFinish()
+        Dim p As New Program("P1")
+        Dim ext As FrmExtension = OpenExtension(p)
+        ext.MenuItem2.PerformClick()
+        ext.btnAdd.PerformClick()
+        ext.txtVFBEG.Text = "0,00"
+        ext.txtVFEND.Text = "1,00"
+        ext.txtVFKGVON.Text = "0,1"
+        ext.txtVFKGBIS.Text = "2,0"
+        Program.Pick(ext.btnVFART, "Bentonit")
+        Assert.Equal({"BE", "Bentonit"}, {ext.txtVFCODE.Text, ext.txtVFTYP.Text})
+        ' No borehole yet: the backfill being edited is still saved before it is cloned.
+        ext.btnClone.PerformClick()
+        Assert.Equal("Bentonit", ext.txtVFTYP.Text)
+        ext.txtVFBEG.Text = "1,00"
+        ext.txtVFEND.Text = "2,00"
+
+        ext.MenuItem3.PerformClick()
+        For Each range As String() In {New String() {"0,00", "2,00"}, New String() {"2,00", "4,00"}}
+            ext.btnAdd.PerformClick()
+            ext.txtELBEG.Text = range(0)
+            ext.txtELEND.Text = range(1)
+            ext.txtELWIDE.Text = "50"
+            Program.Pick(ext.btnELCODE, "Filterrohr")
+            Program.Pick(ext.btnELMAT, "PVC-U")
+        Next
+        Assert.Equal({"FR", "Filterrohr", "PVC-U"}, {ext.txtELCODE.Text, ext.txtELTYP.Text, ext.txtELMAT.Text})
+        ext.btnFirst.PerformClick()
+        Assert.Equal("0,00", ext.txtELBEG.Text)
+        ext.btnLast.PerformClick()
+        Assert.Equal("2,00", ext.txtELBEG.Text)
+        p.Answer(DialogResult.Yes)
+        ext.btnKill.PerformClick()
+        Assert.Equal("0,00", ext.txtELBEG.Text)
+
+        ext.MenuItem1.PerformClick()
+        ext.btnAdd.PerformClick()
+        ext.txtBLBEG.Text = "0,00"
+        ext.txtBLEND.Text = "4,00"
+        ext.txtBLWIDE.Text = "120"
+        Program.Pick(ext.btnBVEF, "Rammkernbohrung")
+        Program.Pick(ext.btnBWEZ, "Schnecke")
+        Dim readOnlyBefore As Boolean = ext.txtBLVERF.ReadOnly
+        ext.btnKorr.PerformClick()
+        Assert.NotEqual(readOnlyBefore, ext.txtBLVERF.ReadOnly)
+
+        ext.btnFrmNext.PerformClick()
+        Assert.NotNull(Program.OpenForm(Of FrmDrill)())
+        Assert.Empty(p.Messages.Skip(1))
+        Assert.Equal({"0,004,00120RammkernbohrungSchnecke"}, Saved(p, "Borehole"))
+        Assert.Equal(2, Saved(p, "Backfill").Count)
+        Assert.Contains("BE", Saved(p, "Backfill")(0))
+        Assert.Equal(1, Saved(p, "WellCasing").Count)
+        p.Quit()
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenus_CutCopyPasteDeleteOnTheFocusedBox()
+        Dim p As New Program("P1")
+        Dim ext As FrmExtension = OpenExtension(p)
+        ext.btnAdd.PerformClick()
+        ext.txtBLBEG.Focus()
+        ext.txtBLBEG.Text = "1,50"
+        ext.MenuItem7.PerformClick()
+        ext.txtBLEND.Focus()
+        ext.MenuItem6.PerformClick()
+        Assert.Equal("1,50", ext.txtBLEND.Text)
+        ext.txtBLEND.Text = "3,00"
+        ext.MenuItem8.PerformClick()
+        Assert.Equal("", ext.txtBLEND.Text)
+        ext.txtBLBEG.Focus()
+        ext.MenuItem6.PerformClick()
+        Assert.Equal("3,00", ext.txtBLBEG.Text)
+        ext.MenuItem5.PerformClick()
+        Assert.Equal("", ext.txtBLBEG.Text)
+        p.Quit()
+    End Sub
 End Class
