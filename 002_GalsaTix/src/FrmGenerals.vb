@@ -716,8 +716,8 @@ Public Class FrmGenerals
         st.month = nsd.month
         st.dayOfWeek = nsd.dayOfWeek
         st.day = nsd.day
-        ' Hour offset applied to the GPS hour when setting the local clock.
-        If nsd.month >= 3 And nsd.day >= 21 And nsd.month <= 10 And nsd.day <= 21 Then
+        ' Hour offset applied to the GPS hour: summer time from 21 March to 21 October.
+        If (nsd.month > 3 Or (nsd.month = 3 And nsd.day >= 21)) And (nsd.month < 10 Or (nsd.month = 10 And nsd.day <= 21)) Then
             st.hour = CShort(nsd.hour + 2)
         Else
             st.hour = CShort(nsd.hour + 1)

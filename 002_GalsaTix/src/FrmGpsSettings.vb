@@ -32,7 +32,7 @@ Public Class FrmGpsSettings
             cmbPari.Text = "Ja"
         End If
         cmbDatabit.Text = m_gpssettings.intDBit
-        cmbStopbit.Text = m_gpssettings.intSBit
+        cmbStopbit.SelectedIndex = Array.IndexOf({1, 3, 2}, m_gpssettings.intSBit)
         cmbProtokoll.Text = m_gpssettings.strProtokoll
 
         Me.Text = m_xmlresources.m_GPS_Row.Item("Form")
@@ -47,12 +47,13 @@ Public Class FrmGpsSettings
     End Sub
 
     Private Sub Anwenden_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
-        m_gpssettings.strPort = cmbPort.SelectedItem
+        m_gpssettings.strPort = cmbPort.Text
         m_gpssettings.intBaud = cmbBaud.SelectedItem
         ' Parity is stored as the list index, so the order Nein, Ja must stay: 0 means no parity.
         m_gpssettings.IntParitaet = cmbPari.SelectedIndex
         m_gpssettings.intDBit = cmbDatabit.SelectedItem()
-        m_gpssettings.intSBit = cmbStopbit.SelectedItem
+        ' Stored as the StopBits value of the entry: "1" One, "1,5" OnePointFive, "2" Two.
+        m_gpssettings.intSBit = {1, 3, 2}(cmbStopbit.SelectedIndex)
         m_gpssettings.strProtokoll = cmbProtokoll.SelectedItem
 
         ' Reading back after writing leaves m_gpssettings holding the persisted values.
