@@ -137,9 +137,9 @@ Public Class FrmDrill
         Dim oldpath As String
         oldpath = AString
         newpath = clsGlobals.activeDrillFolder & "\" & clsGlobals.GraphFolder
-        ' LastIndexOf keeps the leading backslash, so "\Storage Card\a.jpg" appends "\a.jpg" to
-        ' the graphics folder.
-        newpath = newpath & oldpath.Substring(oldpath.LastIndexOf("\"))
+        ' The name is cut at the last separator, kept in front: "\Storage Card\a.jpg" appends "\a.jpg"
+        ' to the graphics folder, and "/srv/a.jpg" (as paths read under Mono) "/a.jpg".
+        newpath = newpath & oldpath.Substring(oldpath.LastIndexOfAny({"\"c, "/"c}))
         Try
             ' An existing file of the same name is overwritten. A failed copy shows no message.
             File.Copy(oldpath, newpath, True)

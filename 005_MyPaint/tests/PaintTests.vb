@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports Xunit
 
 ' Paint driven as a person does: toolbar, colour and width panels, mouse on the drawing, the
@@ -12,20 +11,8 @@ Public Class PaintTests
         Directory.CreateDirectory(m_Dir)
     End Sub
 
-    ' Raises a control's event through its protected On… method, as the control does on input.
-    Private Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal args As EventArgs)
-        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {args})
-    End Sub
-
     Private Shared Sub Tool(ByVal p As Paint, ByVal index As Integer)
         Raise(p.ToolBar1, "OnButtonClick", New ToolBarButtonClickEventArgs(p.ToolBar1.Buttons(index)))
-    End Sub
-
-    Private Shared Sub Drag(ByVal p As Paint, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
-        Raise(p.drawWindow, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x1, y1, 0))
-        Raise(p.drawWindow, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, (x1 + x2) \ 2, (y1 + y2) \ 2, 0))
-        Raise(p.drawWindow, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, x2, y2, 0))
-        Raise(p.drawWindow, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0))
     End Sub
 
     ' Answers the next modal NameEntryDialog with a name, from the dialog's own message loop.
@@ -59,24 +46,24 @@ Public Class PaintTests
         Dim back As Integer = p.drawWindow.BackColor.ToArgb()
         ' The toolbar lies in front, where it can be clicked.
         Assert.Same(p.ToolBar1, p.GetChildAtPoint(p.ToolBar1.Location + New Size(5, 5)))
-        Drag(p, 10, 10, 100, 10)                       ' pen, black
+        Drag(p.drawWindow, 10, 10, 100, 10)                       ' pen, black
         Raise(p.pRed, "OnClick", EventArgs.Empty)
         Tool(p, 1)                                     ' brush, width 5
         Raise(p.pbLinie_4, "OnClick", EventArgs.Empty)
-        Drag(p, 10, 50, 100, 50)
+        Drag(p.drawWindow, 10, 50, 100, 50)
         Raise(p.pBlue, "OnClick", EventArgs.Empty)
         Tool(p, 3)                                     ' line
-        Drag(p, 10, 90, 100, 90)
+        Drag(p.drawWindow, 10, 90, 100, 90)
         Raise(p.pGreen, "OnClick", EventArgs.Empty)
         Tool(p, 5)                                     ' rectangle
-        Drag(p, 10, 120, 100, 160)
+        Drag(p.drawWindow, 10, 120, 100, 160)
         Tool(p, 4)                                     ' circle
-        Drag(p, 10, 170, 100, 210)
+        Drag(p.drawWindow, 10, 170, 100, 210)
         Raise(p.pYellow, "OnClick", EventArgs.Empty)
         Tool(p, 6)                                     ' filled rectangle
-        Drag(p, 130, 10, 200, 60)
+        Drag(p.drawWindow, 130, 10, 200, 60)
         Tool(p, 2)                                     ' eraser over the pen line
-        Drag(p, 80, 0, 80, 20)
+        Drag(p.drawWindow, 80, 0, 80, 20)
 
         AnswerNameDialog("skizze")
         p.cmuItemSaveAs.PerformClick()
@@ -105,7 +92,7 @@ Public Class PaintTests
         p.Show()
         Assert.NotNull(p.drawWindow.Image)
         Raise(p.pRed, "OnClick", EventArgs.Empty)
-        Drag(p, 10, 10, 100, 10)
+        Drag(p.drawWindow, 10, 10, 100, 10)
         p.cmuItemSave.PerformClick()
         Assert.Equal(Color.Red.ToArgb(), Pixel(file, 50, 10))
 
