@@ -1340,73 +1340,25 @@ Public Class FrmExtension
     End Sub
 
     ' Cut, copy, paste and delete of the context menu act on the focused text box of a panel,
-    ' through the copy buffer in clsGlobals.
+    ' through the copy buffer in clsGlobals, not the system clipboard.
     Private Sub MenuItemAusschneiden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
-        Dim aCont As Control
-        Dim aControl As Control
-
-        For Each aCont In Me.Controls
-            If TypeOf aCont Is Panel Then
-                For Each aControl In aCont.Controls
-                    If TypeOf aControl Is TextBox Then
-                        If aControl.Focused Then
-                            ' Uses the copy buffer in clsGlobals, not the system clipboard.
-                            clsGlobals.SetStringCopy(aControl.Text)
-                            aControl.Text = String.Empty
-                        End If
-                    End If
-                Next
-            End If
-        Next
+        Dim box As TextBox = FocusedPanelTextBox(Me)
+        If box IsNot Nothing Then
+            clsGlobals.SetStringCopy(box.Text)
+            box.Text = String.Empty
+        End If
     End Sub
     Private Sub MenuItemKopieren_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
-        Dim aCont As Control
-        Dim aControl As Control
-
-        For Each aCont In Me.Controls
-            If TypeOf aCont Is Panel Then
-                For Each aControl In aCont.Controls
-                    If TypeOf aControl Is TextBox Then
-                        If aControl.Focused Then
-                            ' Copy leaves the text box unchanged; cut above also clears it.
-                            clsGlobals.SetStringCopy(aControl.Text)
-                        End If
-                    End If
-                Next
-            End If
-        Next
+        Dim box As TextBox = FocusedPanelTextBox(Me)
+        If box IsNot Nothing Then clsGlobals.SetStringCopy(box.Text)
     End Sub
     Private Sub MenuItemEinfuegen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
-        Dim aCont As Control
-        Dim aControl As Control
-
-        For Each aCont In Me.Controls
-            If TypeOf aCont Is Panel Then
-                For Each aControl In aCont.Controls
-                    If TypeOf aControl Is TextBox Then
-                        If aControl.Focused Then
-                            aControl.Text = clsGlobals.GetStringCopy()
-                        End If
-                    End If
-                Next
-            End If
-        Next
+        Dim box As TextBox = FocusedPanelTextBox(Me)
+        If box IsNot Nothing Then box.Text = clsGlobals.GetStringCopy()
     End Sub
     Private Sub MenuItemLoeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
-        Dim aCont As Control
-        Dim aControl As Control
-
-        For Each aCont In Me.Controls
-            If TypeOf aCont Is Panel Then
-                For Each aControl In aCont.Controls
-                    If TypeOf aControl Is TextBox Then
-                        If aControl.Focused Then
-                            aControl.Text = String.Empty
-                        End If
-                    End If
-                Next
-            End If
-        Next
+        Dim box As TextBox = FocusedPanelTextBox(Me)
+        If box IsNot Nothing Then box.Text = String.Empty
     End Sub
 
 End Class

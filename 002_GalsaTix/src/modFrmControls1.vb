@@ -175,4 +175,18 @@ Module modFrmControls1
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The focused TextBox placed directly inside a Panel on the form, or Nothing.
+    ''' </summary>
+    Public Function FocusedPanelTextBox(ByVal AForm As Form) As TextBox
+        For Each ctrl As Control In AForm.Controls
+            If TypeOf (ctrl) Is Panel Then
+                For Each ctrl1 As Control In ctrl.Controls
+                    If TypeOf (ctrl1) Is TextBox AndAlso ctrl1.Focused Then Return CType(ctrl1, TextBox)
+                Next
+            End If
+        Next
+        Return Nothing
+    End Function
 End Module
