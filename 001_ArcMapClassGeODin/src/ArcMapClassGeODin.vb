@@ -16,9 +16,7 @@ Imports ESRI.ArcGIS.Framework
 '''  Class
 ''' </remarks>
 ''' 
-<Guid("8e5780c4-2b05-4f85-9443-a46207ec2f92"), _
- ComClass(GeODinCommand.ClassId, GeODinCommand.InterfaceId, GeODinCommand.EventsId), _
- ClassInterface(ClassInterfaceType.None), _
+<ComClass(GeODinCommand.ClassId, GeODinCommand.InterfaceId, GeODinCommand.EventsId), _
  ProgId("ArcMapClassGeODin.GeODinCommand")> _
 Partial Public NotInheritable Class GeODinCommand
     Inherits ESRI.ArcGIS.ADF.BaseClasses.BaseCommand
@@ -163,6 +161,7 @@ Partial Public NotInheritable Class GeODinCommand
     ''' </summary>
     ''' <remarks></remarks>
     Private mApplication As IApplication
+    Private mGdExtension As GeODinExtension
     Private mExtConfig As IExtensionConfig
 #End Region
 End Class
@@ -178,9 +177,7 @@ End Class
 ''' class</remarks>
 ''' </summary>
 ''' 
-<Guid("2bcba4ef-245e-4ee7-b857-d050627ee8da"), _
- ComClass(GeODinCommandApp.ClassId, GeODinCommandApp.InterfaceId, GeODinCommandApp.EventsId), _
- ClassInterface(ClassInterfaceType.None), _
+<ComClass(GeODinCommandApp.ClassId, GeODinCommandApp.InterfaceId, GeODinCommandApp.EventsId), _
  ProgId("ArcMapClassGeODin.GeODinCommandApp")> _
 Public NotInheritable Class GeODinCommandApp
     Inherits ESRI.ArcGIS.ADF.BaseClasses.BaseCommand

@@ -50,7 +50,7 @@ Public Class FgSpatialReferenceConverter
 			If Not (context Is Nothing) AndAlso Not (context.Instance Is Nothing) Then
 
 				' The grid's selected object must implement ICPropertySet, or CType throws.
-				Dim cps As Velralix.CPropertyUI.ICPropertySet = CType(context.Instance, Velralix.CPropertyUI.ICPropertySet)
+				Dim cps As Fg.CPropertyUI.ICPropertySet = CType(context.Instance, Fg.CPropertyUI.ICPropertySet)
 				' While HasSpatialReference is False a placeholder is shown instead of the
 				' reference's name. The editor sets the flag after a successful edit.
 				If cps.HasSpatialReference = True Then

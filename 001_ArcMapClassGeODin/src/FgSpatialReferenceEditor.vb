@@ -25,7 +25,7 @@ Public Class FgSpatialReferenceEditor
 			mService = DirectCast(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
 			If Not mService Is Nothing Then
 				' The selected object must implement ICPropertySet, or CType throws.
-				Dim cps As Velralix.CPropertyUI.ICPropertySet = CType(context.Instance, Velralix.CPropertyUI.ICPropertySet)
+				Dim cps As Fg.CPropertyUI.ICPropertySet = CType(context.Instance, Fg.CPropertyUI.ICPropertySet)
 				Dim pSRefDialog As ISpatialReferenceDialog2 = New SpatialReferenceDialogClass
 				Dim pSpatialReference As ISpatialReference = CType(value, ISpatialReference)
 

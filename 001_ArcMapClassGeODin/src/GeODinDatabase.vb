@@ -187,7 +187,7 @@ Public Class GeODinDatabase
 
         Private _HasSpatialReference As Boolean
         <System.ComponentModel.Browsable(False)> _
-        Public Property HasSpatialReference As Boolean
+        Public Property HasSpatialReference As Boolean Implements Fg.CPropertyUI.ICPropertySet.HasSpatialReference
             Get
                 Return _HasSpatialReference
             End Get
@@ -196,7 +196,7 @@ Public Class GeODinDatabase
             End Set
         End Property
 
-        Public Sub Refresh()
+        Public Sub Refresh() Implements Fg.CPropertyUI.ICPropertySet.Refresh
             ' The grid works on the value from CloneMe, and the database changes only when Apply
             ' runs.
             SpatialReference = ArcMapClassGeODin.Fg.ArcObjectsLib.CloneMe(_ObjTag.SpatialReference)

@@ -1473,6 +1473,25 @@ Public Partial Class GeODinDockableWindow
         ' The node object returns 0 to allow expansion. Any other value cancels it.
         If Not aTreeNodeItf Is Nothing Then e.Cancel = Not (0 = aTreeNodeItf.OnBeforeExpand(e.Node))
     End Sub
+    ''' <summary>
+    ''' Selects the node under the mouse, also for a right click, so the context menus act on it.
+    ''' A left click starts the wait that doubleClickTimer_Tick ends; a second left click inside
+    ''' the double-click area before then makes it a double click.
+    ''' </summary>
+    Private Sub TVwDatabases_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim aNode As TreeNode = TVwDatabases.GetNodeAt(e.Location)
+        If aNode Is Nothing Then Return
+        TVwDatabases.SelectedNode = aNode
+        If e.Button <> MouseButtons.Left Then Return
+        If isFirstClick Then
+            isFirstClick = False
+            doubleClickRectangle = New Rectangle(e.X - SystemInformation.DoubleClickSize.Width \ 2, e.Y - SystemInformation.DoubleClickSize.Height \ 2, _
+                                                 SystemInformation.DoubleClickSize.Width, SystemInformation.DoubleClickSize.Height)
+            doubleClickTimer.Start()
+        ElseIf doubleClickRectangle.Contains(e.Location) Then
+            isDoubleClick = True
+        End If
+    End Sub
     ' ------------------------------------------------------------------
     ' 11.04.2013
     Public Sub doubleClickTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles doubleClickTimer.Tick

@@ -438,14 +438,14 @@ Partial Public Class GeODinExtension
         End Get
     End Property
 
-    Public ReadOnly Property CurrentCulture() As System.Globalization.CultureInfo Implements IGeODinTreeNode.CurrentCulture
+    Public ReadOnly Property CurrentCulture() As System.Globalization.CultureInfo
         Get
             Return _CurrentCulture
         End Get
     End Property
     Friend _CurrentCulture As Globalization.CultureInfo
 
-    Public ReadOnly Property RootDir() As String Implements IGeODinTreeNode.RootDir
+    Public ReadOnly Property RootDir() As String
         Get
             Return _GeODinAF
         End Get
@@ -463,7 +463,7 @@ Partial Public Class GeODinExtension
             End If
         End Get
     End Property
-    Public ReadOnly Property Databases() As GeODinDatabase.Collection Implements IGeODinTreeNode.Databases
+    Public ReadOnly Property Databases() As GeODinDatabase.Collection
         Get
             Return _Databases
         End Get
@@ -500,13 +500,8 @@ Partial Public Class GeODinExtension
     '--- Gebrauchsfertige Routienen für interne Nutzung und Bereitstellung --- am 29.01.2013
     '--- Holen der aoApplication (Guggugs-Version um die aoApplication zu öffnen, wenn sie noch nicht existiert...)
     Friend Shared Function GetApplication() As IApplication
-        Dim aolType As System.Type = Nothing
-        Dim obj As Object
-        ' AppRef yields the application that hosts this code, so this only works inside the host
-        ' process.
-        aolType = System.Type.GetTypeFromProgID("esriFramework.AppRef")
-        obj = Activator.CreateInstance(aolType)
-        Return CType(obj, IApplication)
+        ' The host hands its application to Startup, which keeps it in _aoApplication.
+        Return sGeODinExtension._aoApplication
     End Function
 
 #End Region
@@ -629,7 +624,7 @@ Partial Public Class GeODinExtension
 #End Region
 
 #Region "Hilfsfunktionen zur geziehlten Vergabe von Formular oder Fensterübersch"
-    Public Function GetResTitle(ByRef Name As String, Optional Wert As String = "") As String
+    Public Function GetResTitle(Optional ByRef Name As String = "", Optional Wert As String = "") As String
         ' Wert, when not empty, replaces the resource term as the {0} argument of the
         ' "dlgTitle_Template" format.
         Return String.Format(GetResTerm("dlgTitle_Template"), IIf(Wert <> "", Wert, GetResTerm(Name)))
@@ -794,7 +789,7 @@ Partial Public Class GeODinExtension
 
 #Region "GeODinExtension Interface Implementation"
 
-    Public ReadOnly Property Name() As String Implements ESRI.ArcGIS.esriSystem.IExtension.Name, IGeODinTreeNode.Name
+    Public ReadOnly Property Name() As String Implements ESRI.ArcGIS.esriSystem.IExtension.Name
         Get
             Return "GeODinExtension"
         End Get

@@ -52,6 +52,7 @@ Public Class GeODinObject
 
 
   Private mMxDocument As IMxDocument
+  Private mExtension As GeODinExtension
 
   Private mGeODinLyrProp As String = "XtnID"
   Private mGeODinLyrGUID As String = "{ac660986-ea87-491d-a777-5a5aa3000ad4}"
@@ -1265,7 +1266,7 @@ Public Class GeODinObject
       ' State is only probed while below Connected. Once Connected (or Undefined) it stays until
       ' ComObjectReset recomputes it.
       If _ComState < enumComState.Connected Then
-        If Type.GetTypeFromProgID(mcObjectName, False) Is Nothing Then
+        If TypeFromProgID(mcObjectName) Is Nothing Then
           _ComState = enumComState.NotAvailable
         ElseIf RegHandle > 0 Then
           _ComState = enumComState.Running
@@ -1490,6 +1491,22 @@ Public Class GeODinObject
 
 #Region " Private Methodes "
 
+  Private Shared sProgIDTypes As New Dictionary(Of String, Type)
+
+  ''' <summary>
+  ''' The class registered under a ProgID: a public class of this assembly or of one it
+  ''' references whose ProgId attribute or full name is the ProgID. Nothing when there is none.
+  ''' </summary>
+  Friend Shared Function TypeFromProgID(ByVal aProgID As String) As Type
+    If Not sProgIDTypes.ContainsKey(aProgID) Then
+      Dim lThis As Reflection.Assembly = GetType(GeODinObject).Assembly
+      Dim lAssemblies = {lThis}.Concat(lThis.GetReferencedAssemblies().Select(Function(n) Reflection.Assembly.Load(n)))
+      sProgIDTypes(aProgID) = lAssemblies.SelectMany(Function(a) a.GetExportedTypes()).FirstOrDefault( _
+        Function(t) t.FullName = aProgID OrElse t.GetCustomAttributes(GetType(Runtime.InteropServices.ProgIdAttribute), False).Cast(Of Runtime.InteropServices.ProgIdAttribute)().Any(Function(p) p.Value = aProgID))
+    End If
+    Return sProgIDTypes(aProgID)
+  End Function
+
   Friend Sub ComObjectReset()
 
     If Not _ComObject Is Nothing Then
@@ -1506,7 +1523,7 @@ Public Class GeODinObject
     End If
 
     ' Same probe as ComState, so the state after a reset never stays Connected.
-    If Type.GetTypeFromProgID(mcObjectName, False) Is Nothing Then
+    If TypeFromProgID(mcObjectName) Is Nothing Then
       _ComState = enumComState.NotAvailable
     ElseIf RegHandle > 0 Then
       _ComState = enumComState.Running
@@ -1608,11 +1625,11 @@ Public Class GeODinObject
       actGeODin2Top = GetForegroundWindow()
 
       If RegHandle > 0 Then
-        ' A registered handle means attach to the running instance; otherwise a new server process
-        ' is started.
-        _ComObject = CType(GetObject("", mcObjectName), geodin.GeODinApplication)
+        ' A registered handle means the program is running; either way the class registered under
+        ' the ProgID is made.
+        _ComObject = CType(Activator.CreateInstance(TypeFromProgID(mcObjectName)), geodin.GeODinApplication)
       Else
-        _ComObject = CType(CreateObject(mcObjectName), geodin.GeODinApplication)
+        _ComObject = CType(Activator.CreateInstance(TypeFromProgID(mcObjectName)), geodin.GeODinApplication)
       End If
 
       ' Wait for GrafikGoodies ?! -
@@ -1720,7 +1737,7 @@ Public Class GeODinObject
 
     Try
 
-      If Type.GetTypeFromProgID(mcObjectName, False) Is Nothing Then
+      If TypeFromProgID(mcObjectName) Is Nothing Then
 
         lMsgString = String.Format(gGeODin.GetResTerm("ComObj_NotAvailable"), vbCrLf, RegBuild)
 

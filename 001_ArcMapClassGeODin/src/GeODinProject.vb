@@ -269,7 +269,7 @@ Public Class GeODinProject
         <System.ComponentModel.TypeConverter(GetType(FgSpatialReferenceConverter))> _
         <System.ComponentModel.Editor(GetType(FgSpatialReferenceEditor), _
         GetType(System.Drawing.Design.UITypeEditor))> _
-        Public Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference   ' 'The Projected Coordinate System or the Geographic Coordinate System will be used from the ESRI's SpatialReference
+        Public Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference Implements ArcMapClassGeODin.Fg.CPropertyUI.ICPropertySet.SpatialReference ' 'The Projected Coordinate System or the Geographic Coordinate System will be used from the ESRI's SpatialReference
             Get
                 Return _ObjTag.SpatialReference
             End Get
@@ -281,7 +281,7 @@ Public Class GeODinProject
         End Property
 
         <System.ComponentModel.Browsable(False)> _
-        Public Property HasSpatialReference() As Boolean        ' The Projected Coordinate System or the Geographic Coordinate System will be used from the ESRI's SpatialReference
+        Public Property HasSpatialReference() As Boolean Implements ArcMapClassGeODin.Fg.CPropertyUI.ICPropertySet.HasSpatialReference ' The Projected Coordinate System or the Geographic Coordinate System will be used from the ESRI's SpatialReference
             Get
 
                 ' Kept separately from the project's own flag; setting it does not change which
@@ -336,17 +336,17 @@ Public Class GeODinProject
             _IsChanged = False
         End Sub
 
-        Public Sub OnPropertyValueChanged(ByVal s As Object, ByVal e As System.Windows.Forms.PropertyValueChangedEventArgs)
+        Public Sub OnPropertyValueChanged(ByVal s As Object, ByVal e As System.Windows.Forms.PropertyValueChangedEventArgs) Implements ArcMapClassGeODin.Fg.CPropertyUI.ICPropertySet.OnPropertyValueChanged
         End Sub
 
     End Class
 
-    Public Sub ShowFrmProperty()
+    Public Sub ShowFrmProperty() Implements IGeODinTreeNode.ShowFrmProperty
         ' A new Settings is built per call, so IsChanged starts False every time the page opens.
         GeODinModule.gGeODin.FrmProp.ShowPropSet(New Settings(Me))
     End Sub
 
-    Public Sub OnAppSelectLocation()
+    Public Sub OnAppSelectLocation() Implements IGeODinTreeNode.OnAppSelectLocation
         GeODinModule.gGeODin.App.SelectLocation(_Database, _ID, -1)
     End Sub
 

@@ -172,7 +172,7 @@ Partial Public Class GeODinQuery
     ''' <summary>
     ''' Settings Feature
     ''' </summary>
-    Public Class Settings : Implements Velralix.CPropertyUI.ICPropertySet
+    Public Class Settings : Implements Fg.CPropertyUI.ICPropertySet
         Private _ObjTag As GeODinQuery
         Private _IsChanged As Boolean
 #Region "public Properties"
@@ -230,7 +230,7 @@ Partial Public Class GeODinQuery
         Private _SpatialReference As ISpatialReference
         <Editor(GetType(FgSpatialReferenceEditor), GetType(System.Drawing.Design.UITypeEditor)), TypeConverter(GetType(FgSpatialReferenceConverter))> _
         <DisplayName("Spatial Reference"), Category("Extension"), Description("ESRI Spatial Reference")> _
-        Public Property SpatialReference() As ISpatialReference
+        Public Property SpatialReference() As ISpatialReference Implements Fg.CPropertyUI.ICPropertySet.SpatialReference
             Get
                 Return _SpatialReference
             End Get
@@ -240,7 +240,7 @@ Partial Public Class GeODinQuery
         End Property
         Private _HasSpatialReference As Boolean
         <Browsable(False)> _
-        Public Property HasSpatialReference() As Boolean
+        Public Property HasSpatialReference() As Boolean Implements Fg.CPropertyUI.ICPropertySet.HasSpatialReference
             Get
                 Return _HasSpatialReference
             End Get
@@ -256,45 +256,45 @@ Partial Public Class GeODinQuery
             Me.Refresh()
         End Sub
 
-#Region "Velralix.CPropertyUI.ICPropertySet"
+#Region "Fg.CPropertyUI.ICPropertySet"
         <Browsable(True)> _
-        ReadOnly Property IsChanged() As Boolean Implements Velralix.CPropertyUI.ICPropertySet.IsChanged
+        ReadOnly Property IsChanged() As Boolean Implements Fg.CPropertyUI.ICPropertySet.IsChanged
             Get
                 Return _IsChanged
             End Get
         End Property
         <Browsable(False)> _
-        ReadOnly Property ObjTag() As Object Implements Velralix.CPropertyUI.ICPropertySet.ObjTag
+        ReadOnly Property ObjTag() As Object Implements Fg.CPropertyUI.ICPropertySet.ObjTag
             Get
                 Return Me._ObjTag
             End Get
         End Property
         <Browsable(False)> _
-        ReadOnly Property ObjTitle() As String Implements Velralix.CPropertyUI.ICPropertySet.ObjTitle
+        ReadOnly Property ObjTitle() As String Implements Fg.CPropertyUI.ICPropertySet.ObjTitle
             Get
                 Return gGeODin.GetResTitle("qryPropTitle", "")
             End Get
         End Property
-        <Browsable(False)> ReadOnly Property HlpKeyword() As String Implements Velralix.CPropertyUI.ICPropertySet.HlpKeyword
+        <Browsable(False)> ReadOnly Property HlpKeyword() As String Implements Fg.CPropertyUI.ICPropertySet.HlpKeyword
             Get
                 Return ""
             End Get
         End Property
 
-        Public Sub Refresh() Implements Velralix.CPropertyUI.ICPropertySet.Refresh
+        Public Sub Refresh() Implements Fg.CPropertyUI.ICPropertySet.Refresh
             ' Cloning keeps grid edits away from the query's live object until Apply. The getter
             ' returns the database default when the query has none of its own.
-            SpatialReference = Velralix.ArcObjectsLib.CloneMe(Me._ObjTag.SpatialReference)
+            SpatialReference = Fg.ArcObjectsLib.CloneMe(Me._ObjTag.SpatialReference)
             HasSpatialReference = Me._ObjTag.HasSpatialReference
             Me._IsChanged = False
         End Sub
-        Public Sub Apply() Implements Velralix.CPropertyUI.ICPropertySet.Apply
+        Public Sub Apply() Implements Fg.CPropertyUI.ICPropertySet.Apply
             ' This runs the query's setter, which may rebuild the feature class and may throw.
             Me._ObjTag.SpatialReference = SpatialReference
             Me._IsChanged = False
         End Sub
 
-        Public Sub OnPropertyValueChanged(ByVal s As Object, ByVal e As System.Windows.Forms.PropertyValueChangedEventArgs) Implements Velralix.CPropertyUI.ICPropertySet.OnPropertyValueChanged
+        Public Sub OnPropertyValueChanged(ByVal s As Object, ByVal e As System.Windows.Forms.PropertyValueChangedEventArgs) Implements Fg.CPropertyUI.ICPropertySet.OnPropertyValueChanged
             Try
                 Dim ChangedVar As Boolean
                 ' Cases are matched by DisplayName, so renaming a DisplayName attribute also means
@@ -303,7 +303,7 @@ Partial Public Class GeODinQuery
                     Case "Spatial Reference"
                         ' The editor returns a new object, so spatial references are compared by
                         ' content. Comparing references would report every edit as a change.
-                        ChangedVar = Not Velralix.ArcObjectsLib.CompareSpatialReferences(e.OldValue, e.ChangedItem.Value)
+                        ChangedVar = Not Fg.ArcObjectsLib.CompareSpatialReferences(e.OldValue, e.ChangedItem.Value)
                     Case Else
                         ChangedVar = e.OldValue <> e.ChangedItem.Value
                 End Select
@@ -749,14 +749,14 @@ Partial Public Class GeODinQuery
             ' equal value returns without any work.
             If value Is Nothing AndAlso Not _SpatialReference Is Nothing Then
                 'Nothing
-            ElseIf Velralix.ArcObjectsLib.CompareSpatialReferences(value, _SpatialReference) Then
+            ElseIf Fg.ArcObjectsLib.CompareSpatialReferences(value, _SpatialReference) Then
                 Exit Property
             End If
             Dim OldSpatialReference As ISpatialReference
             OldSpatialReference = Me._SpatialReference
             ' The new value is stored before the update because FClassCreate reads
             ' Me.SpatialReference. On failure the old value is restored and the error rethrown.
-            Me._SpatialReference = Velralix.ArcObjectsLib.CloneMe(value)
+            Me._SpatialReference = Fg.ArcObjectsLib.CloneMe(value)
             Try
                 SpatialReferenceUpdate()
             Catch ex As Exception
@@ -989,17 +989,17 @@ Partial Public Class GeODinQuery
         Select Case System.Type.GetTypeCode(aSqlType)
             Case TypeCode.Empty
             Case TypeCode.Object
-                Return (aFieldDesc And GeODinDatabase.EnumFieldName.Binary)
+                Return (aFieldDesc And GeODinDatabase.EnumFieldType.FieldTypeBlob)
             Case TypeCode.DBNull
             Case TypeCode.Boolean
             Case TypeCode.SByte, TypeCode.Byte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32, TypeCode.Int64, TypeCode.UInt64
-                Return (aFieldDesc And GeODinDatabase.EnumFieldName.Number)
+                Return (aFieldDesc And GeODinDatabase.EnumFieldType.FieldTypeInteger)
             Case TypeCode.Single, TypeCode.Double, TypeCode.Decimal
-                Return (aFieldDesc And GeODinDatabase.EnumFieldName.Float)
+                Return (aFieldDesc And GeODinDatabase.EnumFieldType.FieldTypeDouble)
             Case TypeCode.DateTime
-                Return (aFieldDesc And GeODinDatabase.EnumFieldName.DateTime)
+                Return (aFieldDesc And GeODinDatabase.EnumFieldType.FieldTypeDate)
             Case TypeCode.Char, TypeCode.String
-                Return (aFieldDesc And GeODinDatabase.EnumFieldName.Text)
+                Return (aFieldDesc And GeODinDatabase.EnumFieldType.FieldTypeString)
         End Select
         Return False
     End Function
@@ -1433,7 +1433,7 @@ Partial Public Class GeODinQuery
                 maplyrref.FeatureLayer.FeatureClass = _aoFClass
                 maplyrref.Layer.SpatialReference = Me.SpatialReference
                 If (MapRefr Is Nothing) OrElse MapRefr Is maplyrref.Map Then
-                    Velralix.ArcObjectsLib.CheckGeoTransformation(maplyrref.Map, maplyrref.Layer)
+                    Fg.ArcObjectsLib.CheckGeoTransformation(maplyrref.Map, maplyrref.Layer)
                     MapRefr = maplyrref.Map
                 End If
             Next
@@ -1555,7 +1555,7 @@ Partial Public Class GeODinQuery
             If TypeOf aoSpatialReference Is IUnknownCoordinateSystem Then
                 MsgBox("UnknownCoordinateSystem", MsgBoxStyle.Exclamation, gGeODin.GetResTitle("", "Add FeatureLayer"))
             Else
-                Velralix.ArcObjectsLib.CheckGeoTransformation(aoMap, aoLayer)
+                Fg.ArcObjectsLib.CheckGeoTransformation(aoMap, aoLayer)
             End If
 
             aoMap.AddLayer(aoLayer)

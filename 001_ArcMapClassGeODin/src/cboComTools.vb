@@ -86,6 +86,7 @@ Public NotInheritable Class cboComTools
     Private m_CmdLayout As cmdComToolLayout
 
     Private mGDOApp As GeODinObject
+    Private mGDOXtn As GeODinExtension
     Private mToolsEnabled As Boolean
 
 

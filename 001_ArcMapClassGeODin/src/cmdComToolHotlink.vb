@@ -13,8 +13,6 @@ Imports ESRI.ArcGIS.CatalogUI
 Imports ESRI.ArcGIS.ADF.BaseClasses
 Imports ESRI.ArcGIS.Display
 <ComClass(cmdComToolHotlink.ClassId, cmdComToolHotlink.InterfaceId, cmdComToolHotlink.EventsId)> _
-<Guid("f415823a-82c9-4516-b3d2-4405e1510968")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("ArcMapClassGeODin.cmdComToolHotlink")> _
 Public NotInheritable Class cmdComToolHotlink
     Inherits BaseTool

@@ -13,8 +13,6 @@ Imports ESRI.ArcGIS.ADF
 
 
 <ComClass(cmdComToolLayout.ClassId, cmdComToolLayout.InterfaceId, cmdComToolLayout.EventsId)> _
-<Guid("b025b660-70da-44f3-a1de-05e49686e0ec")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ProgId("ArcMapClassGeODin.cmdComToolLayout")> _
 Public NotInheritable Class cmdComToolLayout
     Inherits BaseCommand

@@ -51,6 +51,7 @@ Public NotInheritable Class cmdXtnHelp
 
 
   Private mApplication As IApplication
+  Private mGdExtension As GeODinExtension
 
   Public Sub New()
     mGdExtension = GeODinExtension.GetGeODinExtension

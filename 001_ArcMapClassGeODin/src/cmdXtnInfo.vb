@@ -52,6 +52,7 @@ Public NotInheritable Class cmdXtnInfo
 
 
   Private mApplication As IApplication
+  Private mGdExtension As GeODinExtension
 
   Public Sub New()
     ' Caption, message and tooltip come from the extension's resource terms, so the extension must

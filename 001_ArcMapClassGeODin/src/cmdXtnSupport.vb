@@ -70,6 +70,7 @@ Public NotInheritable Class cmdXtnSupport
 
 
   Private mApplication As IApplication
+  Private mGdExtension As GeODinExtension
 
   Public Sub New()
     mGdExtension = GeODinExtension.GetGeODinExtension

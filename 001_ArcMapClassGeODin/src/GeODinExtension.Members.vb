@@ -1,0 +1,49 @@
+Imports ESRI.ArcGIS.Catalog
+Imports ESRI.ArcGIS.CatalogUI
+Imports ESRI.ArcGIS.Geodatabase
+
+Partial Public Class GeODinExtension
+
+    ''' <summary>Where the extension keeps the feature classes of its queries.</summary>
+    Public Enum EnumWorkspaceType
+        ScratchGDB
+        FileGDB
+    End Enum
+
+    ''' <summary>The connection to the geology program, made in Startup.</summary>
+    Friend App As GeODinObject
+    ''' <summary>The explorer window; it sets itself here when the host creates it.</summary>
+    Friend DockWin As GeODinDockableWindow
+    ''' <summary>The property window; it sets itself here when the host creates it.</summary>
+    Friend FrmProp As GeODinFrmProperty
+    ''' <summary>The folder of the scratch workspace made in New, for temporary files.</summary>
+    Friend TempPath As String
+    Private mTempFGDB As IWorkspace
+
+    Private Declare Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As System.Drawing.Rectangle) As Boolean
+
+    ''' <summary>
+    ''' Attaches the document's open and close events to OnOpenDoc, OnBeforeCloseDoc and
+    ''' OnCloseDoc.
+    ''' </summary>
+    Private Sub SinkEvents()
+        AddHandler _DocEvents.OpenDocument, AddressOf OnOpenDoc
+        AddHandler _DocEvents.BeforeCloseDocument, AddressOf OnBeforeCloseDoc
+        AddHandler _DocEvents.CloseDocument, AddressOf OnCloseDoc
+    End Sub
+
+    ''' <summary>
+    ''' Lets the user pick a file geodatabase for the workspace; returns the given path when the
+    ''' dialog is cancelled.
+    ''' </summary>
+    Friend Shared Function Execute(ByVal aWsPath As String) As String
+        Dim lGxDialog As IGxDialog = New GxDialogClass
+        CType(lGxDialog, IGxObjectFilterCollection).AddFilter(New GxFilterFileGeodatabasesClass, True)
+        lGxDialog.AllowMultiSelect = False
+        lGxDialog.Title = "GeODin - FileGDB"
+        Dim lEnumGxObject As IEnumGxObject = Nothing
+        If lGxDialog.DoModalOpen(0, lEnumGxObject) Then Return lEnumGxObject.Next.FullName
+        Return aWsPath
+    End Function
+
+End Class
