@@ -140,7 +140,7 @@ Public Partial Class GeODinDockableWindow
     ''' Key of the tree's root node. Every Nodes(dbsTNodeRoot) lookup depends on the root node's
     ''' Name equal to this value.
     ''' </summary>
-    Private Shared dbsTNodeRoot As String = "GeODin"
+    Private Shared dbsTNodeRoot As String = "dbsTNodeRoot"
 
     Private doubleClickRectangle As New Rectangle()
     ''' <summary>

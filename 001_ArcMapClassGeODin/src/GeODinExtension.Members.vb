@@ -1,3 +1,5 @@
+Imports ESRI.ArcGIS.ArcMapUI
+Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Catalog
 Imports ESRI.ArcGIS.CatalogUI
 Imports ESRI.ArcGIS.Geodatabase
@@ -24,12 +26,15 @@ Partial Public Class GeODinExtension
 
     ''' <summary>
     ''' Attaches the document's open and close events to OnOpenDoc, OnBeforeCloseDoc and
-    ''' OnCloseDoc.
+    ''' OnCloseDoc, and the map view's events to OnViewRefreshed and OnItemAdded.
     ''' </summary>
     Private Sub SinkEvents()
         AddHandler _DocEvents.OpenDocument, AddressOf OnOpenDoc
         AddHandler _DocEvents.BeforeCloseDocument, AddressOf OnBeforeCloseDoc
         AddHandler _DocEvents.CloseDocument, AddressOf OnCloseDoc
+        Dim lViewEvents As IActiveViewEvents_Event = CType(CType(_DocEvents, IMxDocument).FocusMap, IActiveViewEvents_Event)
+        AddHandler lViewEvents.ViewRefreshed, AddressOf OnViewRefreshed
+        AddHandler lViewEvents.ItemAdded, AddressOf OnItemAdded
     End Sub
 
     ''' <summary>

@@ -65,6 +65,7 @@ Partial Public Class GeODinExtension
         Private ObjLanguage As String = "en"
         <CategoryAttribute("Current User")> _
         <DescriptionAttribute("Language of GeODin-Extension user interface")> _
+        <TypeConverter(GetType(PropCultuerTypeConverter))> _
         Property Language() As String
             Get
                 Return ObjLanguage
@@ -259,7 +260,7 @@ Partial Public Class GeODinExtension
                 _ObjTag._aoWorkspacePath = ObjWsPath
 
                 ' MxDocument.PropSet
-                _ObjTag.IsDirty()
+                _ObjTag.SetDirty()
 
                 ' In-Memory-Klasses aktualisieren
                 _ObjTag.ReplaceWorkspace()
@@ -275,7 +276,7 @@ Partial Public Class GeODinExtension
                 ' Keeps the configuration's folder in step with the document value.
                 _ObjTag.INI.GeODinAFolder = ObjFullAF
 
-                _ObjTag.IsDirty()
+                _ObjTag.SetDirty()
             End If
 
             _IsChanged = False

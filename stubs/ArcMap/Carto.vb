@@ -113,6 +113,11 @@ Namespace ESRI.ArcGIS.Carto
         ReadOnly Property GeographicTransformations As IGeoTransformationOperationSet
     End Interface
 
+    Public Interface IActiveViewEvents_Event
+        Event ViewRefreshed(ByVal view As IActiveView, ByVal phase As esriViewDrawPhase, ByVal data As Object, ByVal envelope As IEnvelope)
+        Event ItemAdded(ByVal Item As Object)
+    End Interface
+
     Public Interface IGraphicsLayer
     End Interface
 

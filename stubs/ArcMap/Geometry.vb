@@ -56,6 +56,7 @@ Namespace ESRI.ArcGIS.Geometry
     End Interface
 
     ''' <summary>A coordinate system that is known by its name only.</summary>
+    <Serializable()>
     Public Class UnknownCoordinateSystemClass
         Implements IUnknownCoordinateSystem, IClone, IControlPrecision2, ISpatialReferenceResolution
 

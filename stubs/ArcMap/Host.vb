@@ -431,14 +431,14 @@ Namespace ESRI.ArcGIS.Carto
 
     ''' <summary>The map: its layers, the graphics layer, the screen and the selection.</summary>
     Public Class Map
-        Implements IMap, IActiveView, IMapAdmin2, IMapGeographicTransformations, IGeoTransformationOperationSet
+        Implements IMap, IActiveView, IActiveViewEvents_Event, IMapAdmin2, IMapGeographicTransformations, IGeoTransformationOperationSet
 
         Public ReadOnly LayerList As New List(Of ILayer)
         Private ReadOnly mGraphics As New CompositeGraphicsLayer
         Private ReadOnly mScreenDisplay As New ScreenDisplay
 
-        ''' <summary>Raised when the plug-in asks the view to redraw.</summary>
-        Public Event Refreshed As EventHandler
+        Public Event ViewRefreshed(ByVal view As IActiveView, ByVal phase As esriViewDrawPhase, ByVal data As Object, ByVal envelope As IEnvelope) Implements IActiveViewEvents_Event.ViewRefreshed
+        Public Event ItemAdded(ByVal Item As Object) Implements IActiveViewEvents_Event.ItemAdded
 
         Public Property Name As String = "Layers" Implements IMap.Name
         Public Property SpatialReference As ISpatialReference = New UnknownCoordinateSystemClass Implements IMap.SpatialReference
@@ -458,6 +458,7 @@ Namespace ESRI.ArcGIS.Carto
 
         Public Sub AddLayer(ByVal Layer As ILayer) Implements IMap.AddLayer
             LayerList.Insert(0, Layer)
+            RaiseEvent ItemAdded(Layer)
         End Sub
 
         Public Sub DeleteLayer(ByVal Layer As ILayer) Implements IMap.DeleteLayer
@@ -504,11 +505,11 @@ Namespace ESRI.ArcGIS.Carto
         End Property
 
         Public Sub PartialRefresh(ByVal phase As esriViewDrawPhase, ByVal data As Object, ByVal envelope As IEnvelope) Implements IActiveView.PartialRefresh
-            RaiseEvent Refreshed(Me, EventArgs.Empty)
+            RaiseEvent ViewRefreshed(Me, phase, data, envelope)
         End Sub
 
         Public Sub Refresh() Implements IActiveView.Refresh
-            RaiseEvent Refreshed(Me, EventArgs.Empty)
+            RaiseEvent ViewRefreshed(Me, esriViewDrawPhase.esriViewGeography, Nothing, Nothing)
         End Sub
 
         Public ReadOnly Property FocusMap As IMap Implements IActiveView.FocusMap

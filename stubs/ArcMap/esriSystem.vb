@@ -1,5 +1,7 @@
 ' Stand-in for the ArcMap host's object model (ESRI.ArcGIS): the esriSystem and Version parts that
 ' the plug-in 001 calls. Plain classes instead of COM coclasses; no vendor code.
+Imports System.Runtime.Serialization.Formatters.Binary
+
 Namespace ESRI.ArcGIS
     Public Enum esriLicenseProductCode
         esriLicenseProductCodeBasic
@@ -52,9 +54,17 @@ Namespace ESRI.ArcGIS.esriSystem
         Property State As esriExtensionState
     End Interface
 
-    ''' <summary>A byte stream the host hands to IPersistStream; the stand-in carries a .NET stream.</summary>
     Public Interface IStream
     End Interface
+
+    ''' <summary>The host's document file, which the persisting objects write and read in turn.</summary>
+    Public Class DocumentStream
+        Implements IStream
+        Public ReadOnly BaseStream As IO.Stream
+        Public Sub New(ByVal aStream As IO.Stream)
+            BaseStream = aStream
+        End Sub
+    End Class
 
     Public Structure _ULARGE_INTEGER
         Public QuadPart As ULong
@@ -118,10 +128,25 @@ Namespace ESRI.ArcGIS.esriSystem
         Public Sub IsDirty() Implements IPersistStream.IsDirty
         End Sub
 
+        ''' <summary>Reads the names and values that Save wrote at the stream's position.</summary>
         Public Sub Load(ByVal pstm As IStream) Implements IPersistStream.Load
+            Dim lReader As New IO.BinaryReader(CType(pstm, DocumentStream).BaseStream)
+            Dim lBlob As Byte() = lReader.ReadBytes(lReader.ReadInt32())
+            Dim lContent As Object() = CType(New BinaryFormatter().Deserialize(New IO.MemoryStream(lBlob)), Object())
+            mNames.Clear()
+            mNames.AddRange(CType(lContent(0), String()))
+            mValues.Clear()
+            mValues.AddRange(CType(lContent(1), Object()))
         End Sub
 
+        ''' <summary>Writes the names and values at the stream's position, with their length first.</summary>
         Public Sub Save(ByVal pstm As IStream, ByVal fClearDirty As Integer) Implements IPersistStream.Save
+            Dim lBlob As New IO.MemoryStream
+            Call New BinaryFormatter().Serialize(lBlob, New Object() {mNames.ToArray(), mValues.ToArray()})
+            Dim lWriter As New IO.BinaryWriter(CType(pstm, DocumentStream).BaseStream)
+            lWriter.Write(CInt(lBlob.Length))
+            lWriter.Write(lBlob.ToArray())
+            lWriter.Flush()
         End Sub
 
         Public Sub GetSizeMax(ByRef pcbSize As _ULARGE_INTEGER) Implements IPersistStream.GetSizeMax
