@@ -84,7 +84,7 @@ Public Class Host
             If Not mCommands.Values.Any(Function(c) c.GetType() Is lType) Then lCommands.DropDownItems.Add(AddCommand(CType(Activator.CreateInstance(lType), BaseCommand), New ToolStripMenuItem))
         Next
         lMenu.Items.AddRange(New ToolStripItem() {lFile, New ToolStripMenuItem("Extensions", Nothing, lEnabled), lCommands})
-        Controls.AddRange(New Control() {mMapArea, mLayers, lToolbar, lMenu})
+        Controls.AddRange(New Control() {mMapArea, mApp.DockSite, mLayers, lToolbar, lMenu})
         MainMenuStrip = lMenu
         AddHandler mApp.MxDocument.Map.ItemAdded, Sub(item) ShowLayers()
         AddHandler mApp.MxDocument.ContentsChanged, Sub(s, e) ShowLayers()
@@ -99,7 +99,11 @@ Public Class Host
         aItem.ToolTipText = aCommand.Tooltip
         AddHandler aItem.Click, Sub()
                                     If TypeOf aCommand Is BaseTool Then mTool = CType(aCommand, BaseTool)
-                                    aCommand.OnClick()
+                                    Try
+                                        aCommand.OnClick()
+                                    Catch ex As Exception
+                                        MessageBox.Show(ex.Message, aCommand.Caption, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    End Try
                                 End Sub
         mCommands(aItem) = aCommand
         Return aItem

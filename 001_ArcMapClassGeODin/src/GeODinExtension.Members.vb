@@ -1,7 +1,5 @@
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
-Imports ESRI.ArcGIS.Catalog
-Imports ESRI.ArcGIS.CatalogUI
 Imports ESRI.ArcGIS.Geodatabase
 
 Partial Public Class GeODinExtension
@@ -38,17 +36,15 @@ Partial Public Class GeODinExtension
     End Sub
 
     ''' <summary>
-    ''' Lets the user pick a file geodatabase for the workspace; returns the given path when the
-    ''' dialog is cancelled.
+    ''' Lets the user name a file geodatabase for the workspace and creates it; returns the given
+    ''' path when the dialog is cancelled.
     ''' </summary>
     Friend Shared Function Execute(ByVal aWsPath As String) As String
-        Dim lGxDialog As IGxDialog = New GxDialogClass
-        CType(lGxDialog, IGxObjectFilterCollection).AddFilter(New GxFilterFileGeodatabasesClass, True)
-        lGxDialog.AllowMultiSelect = False
-        lGxDialog.Title = "GeODin - FileGDB"
-        Dim lEnumGxObject As IEnumGxObject = Nothing
-        If lGxDialog.DoModalOpen(0, lEnumGxObject) Then Return lEnumGxObject.Next.FullName
-        Return aWsPath
+        Using lDialog As New SaveFileDialog With {.Title = "GeODin - FileGDB", .Filter = "File geodatabase (*.gdb)|*.gdb", .OverwritePrompt = False}
+            If lDialog.ShowDialog() <> DialogResult.OK Then Return aWsPath
+            IO.Directory.CreateDirectory(lDialog.FileName)
+            Return lDialog.FileName
+        End Using
     End Function
 
 End Class

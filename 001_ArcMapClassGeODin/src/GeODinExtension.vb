@@ -677,7 +677,7 @@ Partial Public Class GeODinExtension
                         ' GeoDatabase sicherstellen...
                         Dim lpath As String = Path.GetDirectoryName(_aoWorkspacePath)
                         Dim lfame As String = Path.GetFileName(_aoWorkspacePath)
-                        Dim lGUType As System.Type = System.Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
+                        Dim lGUType As System.Type = GeODinObject.TypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
                         Dim lGU As IWorkspaceFactory2 = CType(Activator.CreateInstance(lGUType), IWorkspaceFactory2)
 
                         ' OpenFromFile needs an existing file geodatabase at _aoWorkspacePath; it

@@ -8,16 +8,87 @@ Public Class ExtensionTests
     ''' window and the connection object are made.</summary>
     <Fact>
     Public Sub HostStartsTheExtension()
-        Dim app As New MxApplication
-        Dim ext As New GeODinExtension
-        app.Extensions.Add(ext)
-        ext.Startup(app)
-        ext.State = esriExtensionState.esriESEnabled
+        Dim app As MxApplication = StartHost()
 
-        Assert.Same(ext, GeODinModule.gGeODin)
-        Assert.Same(ext, app.FindExtensionByCLSID(GeODinBase.Item.ExtensionUID))
+        Assert.Same(app.Extensions(0), GeODinModule.gGeODin)
+        Assert.Same(GeODinModule.gGeODin, app.FindExtensionByCLSID(GeODinBase.Item.ExtensionUID))
         Assert.NotNull(GeODinModule.gGeODin.FrmProp)
         Assert.NotNull(GeODinModule.gGeODin.App)
-        Assert.Equal(esriExtensionState.esriESEnabled, ext.State)
+    End Sub
+
+    <Fact>
+    Public Sub CommandsFollowTheExtensionState()
+        Dim app As MxApplication = StartHost()
+        Dim explorer As New GeODinCommand
+        explorer.OnCreate(app)
+        Assert.True(explorer.Enabled)
+
+        GeODinModule.gGeODin.State = esriExtensionState.esriESDisabled
+        Assert.False(explorer.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ExplorerOpensWithTheDatabaseTreeAndCloses()
+        Dim app As MxApplication = StartHost()
+        Dim explorer As New GeODinCommand
+        explorer.OnCreate(app)
+        explorer.OnClick()
+
+        Assert.True(GeODinModule.gGeODin.IDockableWindow.IsVisible())
+        Dim root As TreeNode = GeODinModule.gGeODin.DockWin.TVwDatabases.Nodes("dbsTNodeRoot")
+        Assert.True(root.IsExpanded)
+        Assert.Equal("Add database", root.Nodes("dbsTNodeAdd").Text)
+
+        Dim toggle As New GeODinDockableWindowCommand
+        toggle.OnCreate(app)
+        toggle.OnClick()
+        Assert.False(GeODinModule.gGeODin.IDockableWindow.IsVisible())
+    End Sub
+
+    <Fact>
+    Public Sub PropertyWindowAppliesTheSettings()
+        Dim app As MxApplication = StartHost()
+        GeODinModule.gGeODin.ShowFrmProperty()
+        Dim settings = CType(GeODinModule.gGeODin.FrmProp.PropGrid.SelectedObject, GeODinExtension.Settings)
+        settings.Language = "de"
+        settings.TimeOut = 250
+        Dim folder As String = ProgramFolder()
+        settings.MxdFullAF = folder
+        settings.Apply()
+
+        Assert.Equal("de", GeODinModule.gGeODin.CurrentCulture.Name)
+        Assert.Equal(250, GeODinModule.gGeODin.App.ComTimeOut)
+        Assert.Equal(folder, GeODinModule.gGeODin.RootDir)
+        Assert.True(app.MxDocument.IsDirty)
+    End Sub
+
+    <Fact>
+    Public Sub InfoBoxShowsTheBuild()
+        Dim app As MxApplication = StartHost()
+        Dim info As New cmdXtnInfo
+        info.OnCreate(app)
+
+        Dim texts As String = CloseWhenShown(Of frmXtnInfo)(AddressOf info.OnClick)
+        Assert.Contains(GeODinExtension.GetLicenceInfo(), texts)
+        Assert.Contains("GeODin Extension for ArcMap", texts)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentKeepsTheSettings()
+        Dim app As MxApplication = StartHost()
+        Dim ext As GeODinExtension = GeODinModule.gGeODin
+        Dim folder As String = ProgramFolder()
+        ext._GeODinAF = folder
+        ext._aoWorkspaceType = GeODinExtension.EnumWorkspaceType.FileGDB
+        Dim file As New IO.MemoryStream
+        ext.Save(New DocumentStream(file), 1)
+
+        ext._GeODinAF = ""
+        ext._aoWorkspaceType = GeODinExtension.EnumWorkspaceType.ScratchGDB
+        file.Position = 0
+        ext.Load(New DocumentStream(file))
+
+        Assert.Equal(folder, ext.RootDir)
+        Assert.Equal(GeODinExtension.EnumWorkspaceType.FileGDB, ext._aoWorkspaceType)
     End Sub
 End Class

@@ -531,3 +531,16 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
         End Function
     End Class
 End Namespace
+
+Namespace ESRI.ArcGIS.DataSourcesGDB
+    ''' <summary>Opens a file geodatabase: a folder that must exist.</summary>
+    <Runtime.InteropServices.ProgId("esriDataSourcesGDB.FileGDBWorkspaceFactory")>
+    Public Class FileGDBWorkspaceFactoryClass
+        Implements Geodatabase.IWorkspaceFactory2
+
+        Public Function OpenFromFile(ByVal fileName As String, ByVal hWnd As Integer) As Geodatabase.IWorkspace Implements Geodatabase.IWorkspaceFactory2.OpenFromFile
+            If Not IO.Directory.Exists(fileName) Then Throw New IO.DirectoryNotFoundException("No file geodatabase at " & fileName)
+            Return New Geodatabase.Workspace(fileName)
+        End Function
+    End Class
+End Namespace

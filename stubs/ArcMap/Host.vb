@@ -10,33 +10,37 @@ Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 
 Namespace ESRI.ArcGIS.Framework
-    ''' <summary>A dockable window: the host shows its definition, a control, in a tool window.</summary>
+    ''' <summary>A dockable window: the host shows its definition, a control, as a page of its dock site.</summary>
     Public Class DockableWindow
         Implements IDockableWindow
 
         Public ReadOnly Definition As IDockableWindowDef
-        Private mForm As Form
+        Private ReadOnly mSite As TabControl
+        Private mPage As TabPage
 
-        Public Sub New(ByVal aDefinition As IDockableWindowDef)
+        Public Sub New(ByVal aDefinition As IDockableWindowDef, ByVal aSite As TabControl)
             Definition = aDefinition
+            mSite = aSite
         End Sub
 
         Public Sub Show(ByVal Show As Boolean) Implements IDockableWindow.Show
-            If mForm Is Nothing Then
-                mForm = New Form With {.Text = Definition.Caption, .Size = New Size(320, 480), .FormBorderStyle = FormBorderStyle.SizableToolWindow}
+            If mPage Is Nothing Then
+                mPage = New TabPage(Definition.Caption)
                 Dim lControl As Control = CType(Definition, Control)
                 lControl.Dock = DockStyle.Fill
-                mForm.Controls.Add(lControl)
-                AddHandler mForm.FormClosing, Sub(s, e)
-                                                  e.Cancel = True
-                                                  mForm.Hide()
-                                              End Sub
+                mPage.Controls.Add(lControl)
             End If
-            mForm.Visible = Show
+            If Show Then
+                If Not IsVisible() Then mSite.TabPages.Add(mPage)
+                mSite.SelectedTab = mPage
+            Else
+                mSite.TabPages.Remove(mPage)
+            End If
+            mSite.Visible = mSite.TabPages.Count > 0
         End Sub
 
         Public Function IsVisible() As Boolean Implements IDockableWindow.IsVisible
-            Return mForm IsNot Nothing AndAlso mForm.Visible
+            Return mPage IsNot Nothing AndAlso mSite.TabPages.Contains(mPage)
         End Function
     End Class
 
@@ -151,6 +155,8 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Public ReadOnly MxDocument As New MxDocument
         Public ReadOnly Extensions As New List(Of IExtension)
         Public ReadOnly DockableWindows As New Dictionary(Of Guid, DockableWindow)
+        ''' <summary>Where the dockable windows are shown, as pages.</summary>
+        Public ReadOnly DockSite As New TabControl With {.Dock = DockStyle.Right, .Width = 320, .Visible = False}
         Private ReadOnly mSelectionEnvironment As New SelectionEnvironment
 
         Public ReadOnly Property Document As IDocument Implements IApplication.Document
@@ -191,7 +197,7 @@ Namespace ESRI.ArcGIS.ArcMapUI
                 Dim lType As Type = AppDomain.CurrentDomain.GetAssemblies().SelectMany(AddressOf TypesOf).FirstOrDefault(Function(t) t.GUID = lGuid AndAlso GetType(IDockableWindowDef).IsAssignableFrom(t))
                 If lType Is Nothing Then Return Nothing
                 Dim lDefinition As IDockableWindowDef = CType(Activator.CreateInstance(lType), IDockableWindowDef)
-                DockableWindows(lGuid) = New DockableWindow(lDefinition)
+                DockableWindows(lGuid) = New DockableWindow(lDefinition, DockSite)
                 lDefinition.OnCreate(Me)
             End If
             Return DockableWindows(lGuid)
