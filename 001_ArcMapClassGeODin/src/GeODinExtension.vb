@@ -310,8 +310,9 @@ Partial Public Class GeODinExtension
                         ObjWsPath = AWsPath
                 End Select
 
-                ' Generell Flag setzen, dass Wert geändert wurde
-                _IsChanged = _IsChanged Or e.OldValue <> e.ChangedItem.Value
+                ' Generell Flag setzen, dass Wert geändert wurde. Mono's grid hands the new value
+                ' as OldValue too, so every edit counts; Apply compares with the live values.
+                _IsChanged = True
 
             Catch ex As Exception
 
