@@ -18,7 +18,7 @@ Public Class Host
     Private ReadOnly mApp As New MxApplication
     Private ReadOnly mPlugIn As Assembly = GetType(ArcMapClassGeODin.GeODinExtension).Assembly
     Private ReadOnly mCommands As New Dictionary(Of ToolStripItem, BaseCommand)
-    Private ReadOnly mLayers As New ListBox With {.Dock = DockStyle.Left, .Width = 180}
+    Private ReadOnly mLayers As New ListBox With {.Dock = DockStyle.Left, .Width = 260}
     Private WithEvents mMapArea As New Panel With {.Dock = DockStyle.Fill, .BackColor = Color.White}
     Private WithEvents mPoll As New Timer With {.Interval = 500}
     Private mTool As BaseTool
@@ -122,7 +122,8 @@ Public Class Host
     Private Sub ShowLayers()
         mLayers.Items.Clear()
         For Each lLayer In mApp.MxDocument.Map.LayerList
-            mLayers.Items.Add(lLayer.Name)
+            Dim lClass = TryCast(CType(lLayer, IFeatureLayer).FeatureClass, ESRI.ArcGIS.Geodatabase.FeatureClass)
+            mLayers.Items.Add(String.Format("{0} ({1})", lLayer.Name, If(lClass Is Nothing, 0, lClass.Rows.Count)))
         Next
     End Sub
 
@@ -131,7 +132,10 @@ Public Class Host
     End Sub
 
     Private Sub mMapArea_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles mMapArea.Resize
-        CType(mApp.MxDocument.Map.ScreenDisplay, ScreenDisplay).Frame = mMapArea.ClientRectangle
+        With CType(mApp.MxDocument.Map.ScreenDisplay, ScreenDisplay)
+            .Frame = mMapArea.ClientRectangle
+            .hWnd = mMapArea.Handle.ToInt32
+        End With
     End Sub
 
     ''' <summary>Writes the document file: each extension saves its part in turn on one stream.</summary>

@@ -342,14 +342,14 @@ Public Class GeODinDatabase
             )
 
             Dim UserMsg As String
-            Dim DbConnection As System.Data.OleDb.OleDbConnectionStringBuilder
+            Dim DbConnection As System.Data.Common.DbConnectionStringBuilder
             Dim DbName As String
             Dim DbADOConnection As String
             Dim qDb As GeODinDatabase = Nothing
             Select Case System.IO.Path.GetExtension(aFileName).ToLower
 
                 Case ".mdb".ToLower
-                    DbConnection = New System.Data.OleDb.OleDbConnectionStringBuilder()
+                    DbConnection = New System.Data.Common.DbConnectionStringBuilder()
                     DbConnection("Provider") = "Microsoft.Jet.OLEDB.4.0"
                     DbConnection("Data Source") = aFileName
                     DbName = System.IO.Path.GetFileNameWithoutExtension(aFileName)
@@ -357,7 +357,7 @@ Public Class GeODinDatabase
                     qDb = New GeODinDatabase(DbName, DbADOConnection, EnumDbSource.USR)
 
                 Case ".accdb".ToLower
-                    DbConnection = New System.Data.OleDb.OleDbConnectionStringBuilder()
+                    DbConnection = New System.Data.Common.DbConnectionStringBuilder()
                     DbConnection("Provider") = "Microsoft.ACE.OLEDB.12.0"
                     DbConnection("Data Source") = aFileName
                     DbName = System.IO.Path.GetFileNameWithoutExtension(aFileName)
@@ -365,7 +365,7 @@ Public Class GeODinDatabase
                     qDb = New GeODinDatabase(DbName, DbADOConnection, EnumDbSource.USR)
 
                 Case ".sdf".ToLower
-                    DbConnection = New System.Data.OleDb.OleDbConnectionStringBuilder()
+                    DbConnection = New System.Data.Common.DbConnectionStringBuilder()
                     DbConnection("Provider") = "Microsoft.SQLSERVER.CE.OLEDB.3.5"
                     DbConnection("Data Source") = aFileName
                     DbName = System.IO.Path.GetFileNameWithoutExtension(aFileName)
@@ -1029,6 +1029,30 @@ Public Class GeODinDatabase
         Return qDb
     End Function
 
+    ''' <summary>
+    ''' A connection for the connection string: MariaDB through MySqlConnector when the provider
+    ''' is "MySqlConnector", otherwise OLE DB, which this runtime does not have. "File Name"
+    ''' names a data link file, whose last line is the connection string; the other keys are
+    ''' added to it.
+    ''' </summary>
+    Friend Shared Function NewConnection(ByVal aConnectionString As String) As System.Data.IDbConnection
+        Dim lBuilder As New System.Data.Common.DbConnectionStringBuilder With {.ConnectionString = aConnectionString}
+        If lBuilder.ContainsKey("File Name") Then
+            Dim lLink As New System.Data.Common.DbConnectionStringBuilder With {.ConnectionString = System.IO.File.ReadAllLines(CStr(lBuilder("File Name"))).Last()}
+            lBuilder.Remove("File Name")
+            For Each lKey As String In lBuilder.Keys
+                lLink(lKey) = lBuilder(lKey)
+            Next
+            lBuilder = lLink
+        End If
+        If lBuilder.ContainsKey("Provider") AndAlso CStr(lBuilder("Provider")) = "MySqlConnector" Then
+            lBuilder.Remove("Provider")
+            Return New MySqlConnector.MySqlConnection(lBuilder.ConnectionString)
+        End If
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New NotSupportedException("OLE DB is not available on this runtime.")
+        Return New System.Data.OleDb.OleDbConnection(lBuilder.ConnectionString)
+    End Function
+
     Private Sub ConnectionDispose()
         If (Not _DbCnn Is Nothing) Then
             _DbCnn.Dispose()
@@ -1097,6 +1121,12 @@ Public Class GeODinDatabase
                     ' yes/true or integrated security is yes/true/sspi.
                     sDbUsrPwd = IIf("|yes|true|".IndexOf(atDbUsrPwi.ToLower) = -1, sDbUsrPwd, False)
                     sDbUsrPwd = IIf("|yes|true|sspi|".IndexOf(atDbUsrInt.ToLower) = -1, sDbUsrPwd, False)
+                Case atGeoDinProvider Like "MySqlConnector*"
+                    ' MariaDB: a server like SQL Server, asking for a login unless the string
+                    ' keeps its credentials.
+                    _DbTyp = EnumDbTyp.Unknown
+                    sDbUsrPwd = True
+                    sDbUsrPwd = IIf("|yes|true|".IndexOf(atDbUsrPwi.ToLower) = -1, sDbUsrPwd, False)
                 Case atGeoDinProvider Like "SQLOLEDB*"
                     _DbTyp = EnumDbTyp.SQLOLEDB
                     sDbUsrPwd = True
@@ -1156,7 +1186,7 @@ Public Class GeODinDatabase
             Try
                 ' This open and close only tests the connection. The closed connection is kept,
                 ' and createDBCommand reopens it when needed.
-                _DbCnn = New System.Data.OleDb.OleDbConnection(cb.ConnectionString)
+                _DbCnn = NewConnection(cb.ConnectionString)
                 _DbCnn.Open()
                 _DbCnn.Close()
             Catch ex As Exception
@@ -1201,7 +1231,7 @@ Public Class GeODinDatabase
         _State = _State And EnumState.DbsUsed
 
         If _DbCnn Is Nothing Then
-            _DbCnn = New System.Data.OleDb.OleDbConnection(_ADOConnection)
+            _DbCnn = NewConnection(_ADOConnection)
         End If
 
         Try

@@ -757,8 +757,8 @@ Public Partial Class GeODinDockableWindow
     ' ------------------------------------------------------------------
     '
     Private Sub ConMenQuery_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ConMenQuery.Opening
-        ConMenProject.Name = TVwDatabases.SelectedNode.Name
-        ConMenProject.Tag = TVwDatabases.SelectedNode.Tag
+        ConMenQuery.Name = TVwDatabases.SelectedNode.Name
+        ConMenQuery.Tag = TVwDatabases.SelectedNode.Tag
         ' Every item is hidden first, then re-shown according to whether the node is a query group
         ' or a single query.
         TSItemQueryLyrUpdate.Available = False
@@ -1250,10 +1250,9 @@ Public Partial Class GeODinDockableWindow
 
             For Each Project As GeODinProject In Database.Projects
                 If Not aPrjNode.Nodes.ContainsKey(Project.ID) Then
-                    ' Projects are inserted at Count - 2, keeping the last two children at the
-                    ' end. With two existing children, for example, a new project goes in at index
-                    ' 0.
-                    aPrjNode.Nodes.Insert(aPrjNode.Nodes.Count - 2, Project.GetNode)
+                    ' Projects are inserted at Count - 1, keeping the user-query node that
+                    ' GeODinDatabase.GetNode makes at the end.
+                    aPrjNode.Nodes.Insert(aPrjNode.Nodes.Count - 1, Project.GetNode)
                 End If
             Next
 
@@ -1291,7 +1290,23 @@ Public Partial Class GeODinDockableWindow
     End Sub
     ' ------------------------------------------------------------------
     ' 19.02.2011
+    ''' <summary>
+    ''' Shows the project of the node (by default the selected one) as it now is: an open project
+    ''' gets its query tree again and is expanded, a closed one is collapsed.
+    ''' </summary>
     Friend Sub TVwDatabases_UpdatePrjNode(Optional ByRef aNode As TreeNode = Nothing)
+        If aNode Is Nothing Then aNode = TVwDatabases.SelectedNode
+        Dim aProject As GeODinProject = CType(aNode.Tag, GeODinProject)
+        If aProject.State And GeODinProject.StateEnum.PrjOpen Then
+            aNode.ImageIndex = IIf(aProject.State And GeODinProject.StateEnum.PrjUnknown, ImgGeODin_16.ProjectExclamation, ImgGeODin_16.ProjectOpen)
+            aProject.UpdateSubTree(aNode)
+            TVwDatabases_UpdateQryTree(aNode)
+            aNode.Expand()
+        Else
+            aNode.ImageIndex = IIf(aProject.State And GeODinProject.StateEnum.PrjUnknown, ImgGeODin_16.ProjectExclamation, ImgGeODin_16.ProjectClose)
+            aNode.Collapse()
+        End If
+        aNode.SelectedImageIndex = aNode.ImageIndex
     End Sub
     ' ------------------------------------------------------------------
     ' 

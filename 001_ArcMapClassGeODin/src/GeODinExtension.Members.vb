@@ -20,7 +20,13 @@ Partial Public Class GeODinExtension
     Friend TempPath As String
     Private mTempFGDB As IWorkspace
 
-    Private Declare Function GetWindowRect Lib "user32" (ByVal hWnd As Integer, ByRef lpRect As System.Drawing.Rectangle) As Boolean
+    ''' <summary>The screen rectangle of the window with that handle, here the map view's.</summary>
+    Private Shared Function GetWindowRect(ByVal hWnd As Integer, ByRef lpRect As System.Drawing.Rectangle) As Boolean
+        Dim lView As Control = Control.FromHandle(New IntPtr(hWnd))
+        If lView Is Nothing Then Return False
+        lpRect = lView.RectangleToScreen(lView.ClientRectangle)
+        Return True
+    End Function
 
     ''' <summary>
     ''' Attaches the document's open and close events to OnOpenDoc, OnBeforeCloseDoc and

@@ -1514,7 +1514,7 @@ Public Class GeODinObject
       ' ReleaseComObject returns the remaining reference count. Looping to zero drops every
       ' reference this process holds on the server.
       Do
-        i = System.Runtime.InteropServices.Marshal.ReleaseComObject(_ComObject)
+        If System.Runtime.InteropServices.Marshal.IsComObject(_ComObject) Then i = System.Runtime.InteropServices.Marshal.ReleaseComObject(_ComObject)
       Loop While i > 0
 
       _ComObject = Nothing

@@ -121,7 +121,7 @@ Partial Public Class GeODinQuery
         Public Function newXtnQeryID() As Integer
             ' Gaps are never reused. XtnQuery IDs 1 and 3 give 4, and entries of other types count
             ' as 0.
-            Return 1 + Me.Max(Function(qry) IIf(qry._QryDesc = EnumDesc.XtnQuery, qry._ID, 0))
+            Return 1 + Me.Select(Function(qry) CInt(IIf(qry._QryDesc = EnumDesc.XtnQuery, qry._ID, 0))).DefaultIfEmpty(0).Max()
         End Function
         ''' <summary>
         ''' Entfernt alle Queries die atMXD definiert sind
@@ -894,7 +894,7 @@ Partial Public Class GeODinQuery
         Dim aID As Integer = NOT_SET
         If aState And EnumState.atMXD Then
             If aID = NOT_SET Then
-                aID = _Database.Queries.Max(Function(db) IIf(db.QryID = NOT_SET, iMIN - 1, db.QryID)) + 1
+                aID = _Database.Queries.Select(Function(db) CInt(IIf(db.QryID = NOT_SET, iMIN - 1, db.QryID))).DefaultIfEmpty(iMIN - 1).Max() + 1
                 If aID > iMAX Then aID = NOT_SET
             End If
             ' If the top is taken, the next try is one below the lowest ID. For example, with 4095
@@ -1701,7 +1701,7 @@ Partial Public Class GeODinQuery
     End Function
 
     Public Sub Release(ByVal comObj As Object)
-        If Not IsNothing(comObj) Then
+        If Not IsNothing(comObj) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(comObj) Then
             Dim refCount As Integer = 0
             Do
                 ' ReleaseComObject acts on the runtime callable wrapper that all managed

@@ -62,7 +62,7 @@ Public Class GeODinSqlQueryBuilder
             Dim oGeODinQuery As GeODinQuery = CType(Me.Tag, GeODinQuery)
 
             ' -- set connection of metadataprovier
-            Dim oConn As New OleDbConnection(oGeODinQuery.Database.ADOConnection)
+            Dim oConn As IDbConnection = GeODinDatabase.NewConnection(oGeODinQuery.Database.ADOConnection)
             oOleDbMetadataProvider.Connection = oConn
 
             With CtrQueryBuilder
@@ -109,7 +109,7 @@ Public Class GeODinSqlQueryBuilder
                 Case DialogResult.OK
                     ' -- Prüfung bestanden
                     oGeODinQuery.SQL = CType(CtrQueryBuilder.Query, SubQuery).FirstSelect.SQL.ToString
-                    Me.Close()
+                    Me.DialogResult = DialogResult.OK
                 Case DialogResult.Cancel
                     ' -- Prüfung bestanden, aber mit Warnung
                     Me.Close()

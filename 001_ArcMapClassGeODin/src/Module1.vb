@@ -62,7 +62,7 @@ Module Module1
     Public Sub Release(ByVal comObj As Object)
 
         'If the user failed to send the object in return nothing 
-        If IsNothing(comObj) = True Then Return
+        If IsNothing(comObj) = True OrElse Not IsComObject(comObj) Then Return
 
         'Release the COM object after reference count is 0 
         Dim refCount As Integer = 0

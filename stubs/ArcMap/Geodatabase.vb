@@ -171,7 +171,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
 
         Public Sub Search(ByVal QueryFilter As IQueryFilter, ByVal Recycling As Boolean, ByRef Cursor As ICursor) Implements ISelectionSet.Search
-            Cursor = New FeatureCursor(mClass, mClass.mRows.Where(Function(r) OIDs.Contains(CInt(r.Value(mClass.FindField(mClass.OIDFieldName))))))
+            Cursor = New FeatureCursor(mClass, mClass.Rows.Where(Function(r) OIDs.Contains(CInt(r.Value(mClass.FindField(mClass.OIDFieldName))))))
         End Sub
 
         Public Sub Add(ByVal OID As Integer) Implements ISelectionSet.Add
@@ -398,7 +398,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Friend ReadOnly mWorkspace As Workspace
         Friend ReadOnly mName As String
         Friend ReadOnly mFields As New Fields
-        Friend ReadOnly mRows As New List(Of Feature)
+        Public ReadOnly Rows As New List(Of Feature)
         Private ReadOnly mShapeFieldName As String
         Private mNextOID As Integer = 1
 
@@ -418,7 +418,7 @@ Namespace ESRI.ArcGIS.Geodatabase
             Next
             lRow.Shape = aRow.Shape
             lRow.mValues(OIDFieldName) = mNextOID
-            mRows.Add(lRow)
+            Rows.Add(lRow)
             mNextOID += 1
             Return mNextOID - 1
         End Function
@@ -471,7 +471,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         Public Sub DeleteSearchedRows(ByVal QueryFilter As IQueryFilter) Implements ITable.DeleteSearchedRows
-            mRows.Clear()
+            Rows.Clear()
         End Sub
 
         Public ReadOnly Property SpatialReference As ISpatialReference Implements IGeoDataset.SpatialReference

@@ -490,7 +490,7 @@ Namespace ESRI.ArcGIS.Carto
                 If lMethod = esriSelectionResultEnum.esriSelectionResultNew Then lSet.OIDs.Clear()
                 Dim lClass As Geodatabase.FeatureClass = CType(lLayer.FeatureClass, Geodatabase.FeatureClass)
                 Dim lOID As Integer = lClass.FindField(lClass.OIDFieldName)
-                For Each lRow As Feature In lClass.mRows
+                For Each lRow As Feature In lClass.Rows
                     If lRow.Shape Is Nothing OrElse lArea Is Nothing Then Continue For
                     Dim lEnv As IEnvelope = lRow.Shape.Envelope
                     If lEnv.XMax < lArea.XMin OrElse lEnv.XMin > lArea.XMax OrElse lEnv.YMax < lArea.YMin OrElse lEnv.YMin > lArea.YMax Then Continue For

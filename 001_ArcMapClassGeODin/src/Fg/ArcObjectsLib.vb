@@ -13,7 +13,7 @@ Public Class ArcObjectsLib
     ''' to the same wrapper can use the object afterwards.
     ''' </summary>
     Public Shared Sub Release(ByVal aComObj As Object)
-        If Not IsNothing(aComObj) Then
+        If Not IsNothing(aComObj) AndAlso Marshal.IsComObject(aComObj) Then
             Dim i As Integer = 0
             Do
                 i = Marshal.ReleaseComObject(aComObj)
