@@ -984,8 +984,8 @@ Public Partial Class GeODinDockableWindow
                 aPrjID = ""
                 aPrjName = ""
             End If
-            ' Matches queries of this project whose QryDesc equals the group's value.
-            aQryList = aDatabase.Queries.FindAll(Function(qry As GeODinQuery) qry.PrjID = aPrjID And qry.QryDesc = aQryDesc)
+            ' Matches queries of this project in the group, as TVwDatabases_UpdateQryTree lists them.
+            aQryList = aDatabase.Queries.FindAll(Function(qry As GeODinQuery) qry.PrjID = aPrjID And (qry.QryDesc And aQryDesc))
             aMessage = String.Format(GeODinModule.gGeODin.GetResTerm(CStr(IIf(aQryList.Count = 1, "dlgMessRemove_Query_1", "dlgMessRemove_Query_N"))), "", aMessage)
             For Each aQuery In aQryList
                 aMessage = String.Format("{1}{0} •  »{2}«", vbCrLf, aMessage, aQuery.Name)

@@ -68,7 +68,7 @@ Public Class ExtensionTests
         Dim info As New cmdXtnInfo
         info.OnCreate(app)
 
-        Dim texts As String = CloseWhenShown(Of frmXtnInfo)(AddressOf info.OnClick)
+        Dim texts As String = Answering(AddressOf info.OnClick)(0)
         Assert.Contains(GeODinExtension.GetLicenceInfo(), texts)
         Assert.Contains("GeODin Extension for ArcMap", texts)
     End Sub
