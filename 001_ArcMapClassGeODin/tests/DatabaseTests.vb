@@ -131,13 +131,14 @@ Public Class DatabaseTests
         Dim window As GeODinDockableWindow = UseDatabase(Demo)
         Dim features As FeatureClass = AddBoreholes(window)
         Dim before As Integer = features.Rows.Count
-        Rows("INSERT INTO GEODIN_LOC_LOCREG VALUES (@p0, 99, 'RHEIN10099LOC001', 'B99', 'Test borehole', 2577000, 5621000, 60, 40, 'BOREHOLE')", "RHEIN1")
+        Rows("INSERT INTO GEODIN_LOC_LOCREG VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9)",
+             "RHEIN1", 99, "RHEIN10099LOC001", "B99", "Test borehole", 2577000.0, 5621000.0, 60.0, 40.0, "BOREHOLE")
         Try
             Answering(AddressOf window.TSItemQueryLyrUpdate.PerformClick)
             Dim layer As IFeatureLayer = CType(GeODinModule.gGeODin.Application.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap.Layers.Next
             Assert.Equal(before + 1, CType(layer.FeatureClass, FeatureClass).Rows.Count)
         Finally
-            Rows("DELETE FROM GEODIN_LOC_LOCREG WHERE PRJ_ID = @p0 AND LOCID = 99", "RHEIN1")
+            Rows("DELETE FROM GEODIN_LOC_LOCREG WHERE PRJ_ID = @p0 AND LOCID = @p1", "RHEIN1", 99)
         End Try
 
         Dim project As TreeNode = DatabaseNode(window, Demo).Nodes("RHEIN1")

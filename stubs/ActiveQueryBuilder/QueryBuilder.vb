@@ -89,7 +89,7 @@ Public Class SubQuery
     Public ReadOnly Property FirstSelect As New SelectPart
 End Class
 
-''' <summary>The builder: a list of the connection's tables and the SQL text.</summary>
+''' <summary>The builder: a list of the tables of the connection's database and the SQL text.</summary>
 Public Class QueryBuilder
     Inherits UserControl
 
@@ -146,6 +146,7 @@ Public Class QueryBuilder
         For Each lRow As DataRow In lConnection.GetSchema("Tables").Rows
             Dim lSchema As String = lRow("TABLE_SCHEMA").ToString
             Dim lName As String = lRow("TABLE_NAME").ToString
+            If lConnection.Database <> "" AndAlso Not String.Equals(lSchema, lConnection.Database, StringComparison.OrdinalIgnoreCase) Then Continue For
             If MetadataFilter.Count = 0 OrElse MetadataFilter.Exists(Function(f) Not f.Exclude AndAlso f.Matches(lSchema, lName)) Then
                 mTables.Items.Add(lName)
             End If

@@ -1,13 +1,19 @@
 ' Stand-in for the geology program's automation server (ProgId geodin.GeODinApplication), which
-' the plug-in 001 drives over COM. The program itself is not rebuilt: this plain class answers
-' its licence without the module that the plug-in needs, and every other call reports that the
-' program is not here.
+' the plug-in 001 drives over COM. The program itself is not rebuilt: this plain class records
+' its build when started, answers its licence without the module that the plug-in needs, and
+' every other call reports that the program is not here.
 Imports System.Runtime.InteropServices
 
 <ProgId("geodin.GeODinApplication")>
 Public Class GeODinApplication
 
     Private Const NotHere As String = "The geology program is a stand-in here."
+    Private Const Build As String = "S0011226"
+
+    ''' <summary>Starting the program records its build where the program keeps it.</summary>
+    Public Sub New()
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\GeODin-System\System", "Build", Build)
+    End Sub
 
     Private mExceptionValue As Integer
     Private mExceptionMsg As String = ""
@@ -16,7 +22,7 @@ Public Class GeODinApplication
     Public ReadOnly Property LicenceInfo As String
         Get
             Answer(0, "")
-            Return String.Join(vbCrLf, "Build: S0011226", "Dongle: none", "- Database", "- Graphics")
+            Return String.Join(vbCrLf, "Build: " & Build, "Dongle: none", "- Database", "- Graphics")
         End Get
     End Property
 
