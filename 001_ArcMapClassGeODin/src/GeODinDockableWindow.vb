@@ -489,7 +489,7 @@ Public Partial Class GeODinDockableWindow
         Dim aButtons As MessageBoxButtons
         Dim aCaption As String
         Dim aMessage As String = ""
-        aCaption = TSItemQueryRmAll.Text
+        aCaption = TSItemDatabaseCnnRm.Text
         aButtons = MessageBoxButtons.OKCancel
         Dim aResult As System.Windows.Forms.DialogResult
         Try
@@ -633,7 +633,7 @@ Public Partial Class GeODinDockableWindow
         Dim aButtons As MessageBoxButtons
         Dim aCaption As String
         Dim aMessage As String = ""
-        aCaption = TSItemQueryRmAll.Text
+        aCaption = TSItemDatabaseRootRmAll.Text
         aButtons = MessageBoxButtons.OKCancel
         Dim aResult As System.Windows.Forms.DialogResult
         Dim aDatabases As GeODinDatabase.Collection
