@@ -4,6 +4,7 @@ Imports ESRI.ArcGIS.ADF.BaseClasses
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.esriSystem
+Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.SystemUI
 
 ''' <summary>
@@ -109,9 +110,13 @@ Public Class Host
         Return aItem
     End Function
 
-    ''' <summary>The host asks each command for its state, as ArcMap does while idle.</summary>
+    ''' <summary>The host asks each command for its state, as ArcMap does while idle, and shows
+    ''' the face a command gave its item in the command bars.</summary>
     Private Sub mPoll_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mPoll.Tick
         For Each lPair In mCommands
+            Dim lFace As CommandItem = Nothing
+            Dim lProgID = lPair.Value.GetType().GetCustomAttributes(GetType(ProgIdAttribute), False).Cast(Of ProgIdAttribute)().FirstOrDefault()
+            If lProgID IsNot Nothing AndAlso CType(mApp.MxDocument.CommandBars, CommandBars).Items.TryGetValue(lProgID.Value, lFace) Then lPair.Key.Image = CType(lFace.FaceID, Image)
             lPair.Key.Enabled = lPair.Value.Enabled
             If Not TypeOf lPair.Key Is ToolStripComboBox Then lPair.Key.Text = lPair.Value.Caption
             If TypeOf lPair.Key Is ToolStripButton Then CType(lPair.Key, ToolStripButton).Checked = lPair.Value.Checked OrElse lPair.Value Is mTool
