@@ -1121,7 +1121,7 @@ Public Class GeODinDatabase
                     ' yes/true or integrated security is yes/true/sspi.
                     sDbUsrPwd = IIf("|yes|true|".IndexOf(atDbUsrPwi.ToLower) = -1, sDbUsrPwd, False)
                     sDbUsrPwd = IIf("|yes|true|sspi|".IndexOf(atDbUsrInt.ToLower) = -1, sDbUsrPwd, False)
-                Case atGeoDinProvider Like "MySqlConnector*"
+                Case atGeoDinProvider = "MySqlConnector"
                     ' MariaDB: a server like SQL Server, asking for a login unless the string
                     ' keeps its credentials.
                     _DbTyp = EnumDbTyp.Unknown

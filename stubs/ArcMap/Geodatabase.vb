@@ -171,7 +171,8 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
 
         Public Sub Search(ByVal QueryFilter As IQueryFilter, ByVal Recycling As Boolean, ByRef Cursor As ICursor) Implements ISelectionSet.Search
-            Cursor = New FeatureCursor(mClass, mClass.Rows.Where(Function(r) OIDs.Contains(CInt(r.Value(mClass.FindField(mClass.OIDFieldName))))))
+            Dim lOID As Integer = mClass.FindField(mClass.OIDFieldName)
+            Cursor = New FeatureCursor(mClass, mClass.Rows.Where(Function(r) OIDs.Contains(CInt(r.Value(lOID)))))
         End Sub
 
         Public Sub Add(ByVal OID As Integer) Implements ISelectionSet.Add
