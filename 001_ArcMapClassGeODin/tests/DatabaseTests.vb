@@ -6,10 +6,19 @@ Imports Xunit
 
 ''' <summary>The geology database on the local MariaDB server that .ci/run starts.</summary>
 Public Class DatabaseTests
+    Implements IDisposable
+
     Private Const Demo As String = "geodin test"
 
     Public Sub New()
         RegisterDatabase(Demo, True)
+    End Sub
+
+    ''' <summary>Takes back the registrations the tests made in the user's registry.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each name As String In {Demo, "geodin login"}
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\GeODin-System\Database\" & name, False)
+        Next
     End Sub
 
     ''' <summary>Runs SQL on the demo database directly, with its values as parameters.</summary>

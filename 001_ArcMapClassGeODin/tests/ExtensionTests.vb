@@ -1,9 +1,12 @@
 Imports ArcMapClassGeODin
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.esriSystem
+Imports Microsoft.Win32
 Imports Xunit
 
 Public Class ExtensionTests
+    Private Const SettingsKey As String = "HKEY_CURRENT_USER\Software\GeODin-System\Extension\ArcGeODin"
+
     ''' <summary>The host creates the extension and starts it: it finds itself, the property
     ''' window and the connection object are made.</summary>
     <Fact>
@@ -50,16 +53,26 @@ Public Class ExtensionTests
         Dim app As MxApplication = StartHost()
         GeODinModule.gGeODin.ShowFrmProperty()
         Dim settings = CType(GeODinModule.gGeODin.FrmProp.PropGrid.SelectedObject, GeODinExtension.Settings)
-        settings.Language = "de"
-        settings.TimeOut = 250
-        Dim folder As String = ProgramFolder()
-        settings.MxdFullAF = folder
-        settings.Apply()
+        Dim other As String = If(GeODinModule.gGeODin.CurrentCulture.TwoLetterISOLanguageName = "de", "en", "de")
+        Dim language As Object = Registry.GetValue(SettingsKey, "Language", Nothing)
+        Dim timeOut As Object = Registry.GetValue(SettingsKey, "TimeOut", Nothing)
+        Try
+            settings.Language = other
+            settings.TimeOut = 250
+            Dim folder As String = ProgramFolder()
+            settings.MxdFullAF = folder
+            settings.Apply()
 
-        Assert.Equal("de", GeODinModule.gGeODin.CurrentCulture.Name)
-        Assert.Equal(250, GeODinModule.gGeODin.App.ComTimeOut)
-        Assert.Equal(folder, GeODinModule.gGeODin.RootDir)
-        Assert.True(app.MxDocument.IsDirty)
+            Assert.Equal(other, GeODinModule.gGeODin.CurrentCulture.Name)
+            Assert.Equal(other, Registry.GetValue(SettingsKey, "Language", Nothing))
+            Assert.Equal(250, GeODinModule.gGeODin.App.ComTimeOut)
+            Assert.Equal(folder, GeODinModule.gGeODin.RootDir)
+            Assert.True(app.MxDocument.IsDirty)
+        Finally
+            ' The next extension started in this run or a later one reads these values.
+            RestoreValue(SettingsKey, "Language", language)
+            RestoreValue(SettingsKey, "TimeOut", timeOut)
+        End Try
     End Sub
 
     <Fact>

@@ -28,6 +28,17 @@ Friend Module HostHelper
                           DbServer & If(withCredentials, ";Persist Security Info=True;User ID=" & DbUser & ";Password=" & DbPassword, ""))
     End Sub
 
+    ''' <summary>Puts a registry value back as it was before a test (Nothing: there was none).</summary>
+    Public Sub RestoreValue(ByVal key As String, ByVal name As String, ByVal value As Object)
+        If value IsNot Nothing Then
+            Registry.SetValue(key, name, value)
+        Else
+            Using opened As RegistryKey = Registry.CurrentUser.OpenSubKey(key.Substring("HKEY_CURRENT_USER\".Length), True)
+                If opened IsNot Nothing Then opened.DeleteValue(name, False)
+            End Using
+        End If
+    End Sub
+
     ''' <summary>Starts the host, opens the explorer and uses the registered database from the add
     ''' menu; returns the explorer window.</summary>
     Public Function UseDatabase(ByVal name As String, ParamArray answers As Action(Of Form)()) As GeODinDockableWindow

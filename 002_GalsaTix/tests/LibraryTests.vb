@@ -70,6 +70,7 @@ Public Class LibraryTests
     Public Sub Rfid_TagReadIntoDrillingAndSampleId()
         Dim syvar As String = Path.Combine(Program.SysFolder, "SYVAR.xml")
         Dim settings As String = File.ReadAllText(syvar)
+        Dim made As Boolean = Not Directory.Exists("/Windows")
         Directory.CreateDirectory("/Windows")
         File.Copy(Path.Combine(Path.GetDirectoryName(Program.SysFolder), "libScanAPI.so"), "/Windows/ScanAPI.dll", True)
         File.WriteAllText(syvar, settings.Replace("<RFID>No</RFID>", "<RFID>Yes</RFID>"))
@@ -97,6 +98,8 @@ Public Class LibraryTests
             p.Quit()
         Finally
             File.WriteAllText(syvar, settings)
+            File.Delete("/Windows/ScanAPI.dll")
+            If made Then Directory.Delete("/Windows")
         End Try
     End Sub
 End Class
