@@ -48,10 +48,10 @@ Public Class FrmGpsSettings
 
     Private Sub Anwenden_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         m_gpssettings.strPort = cmbPort.Text
-        m_gpssettings.intBaud = cmbBaud.SelectedItem
+        m_gpssettings.intBaud = cmbBaud.Text
         ' Parity is stored as the list index, so the order Nein, Ja must stay: 0 means no parity.
         m_gpssettings.IntParitaet = cmbPari.SelectedIndex
-        m_gpssettings.intDBit = cmbDatabit.SelectedItem()
+        m_gpssettings.intDBit = cmbDatabit.Text
         ' Stored as the StopBits value of the entry: "1" One, "1,5" OnePointFive, "2" Two.
         m_gpssettings.intSBit = {1, 3, 2}(cmbStopbit.SelectedIndex)
         m_gpssettings.strProtokoll = cmbProtokoll.SelectedItem

@@ -33,7 +33,7 @@ Partial Class FrmMain
         'ProgressBar1
         '
         Me.ProgressBar1.Location = New System.Drawing.Point(20, 140)
-        Me.ProgressBar1.Maximum = 17
+        Me.ProgressBar1.Maximum = 11
         Me.ProgressBar1.Name = "ProgressBar1"
         Me.ProgressBar1.Size = New System.Drawing.Size(200, 20)
         '

@@ -298,6 +298,7 @@ Public Class FrmProjekt
             If Directory.Exists(APfadChange) = False Then
                 Directory.CreateDirectory(APfadChange)
             End If
+            Activated_Form("", 0)
         End If
         ' Both flags are cleared, so a later GetPath event does nothing until a menu item sets one
         ' again.

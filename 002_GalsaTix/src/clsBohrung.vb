@@ -279,7 +279,7 @@ Public Class clsBohrung
                             For Each xchildnode In xnode.ChildNodes
                                 ' General data is stored in document order, so its index matches
                                 ' the position used when writing.
-                                m_generals.Add(xchildnode.InnerXml)
+                                m_generals.Add(xchildnode.InnerText)
                             Next
 
                         Case m_xmlressources.m_B_Row("Layers")

@@ -215,9 +215,8 @@ Public Class clsWB
        mydoc.Load(clsGlobals.SysFolder & AName & ".xml")
        For Each Node In mydoc.DocumentElement
            If Node.Name = ATag Then
-               ' Only direct children of the root with tag ATag count. InnerXml keeps entity
-               ' references as stored, so "A&B" comes back as "A&amp;B".
-               AList.Add(Node.InnerXml.ToString)
+               ' Only direct children of the root with tag ATag count.
+               AList.Add(Node.InnerText.ToString)
            End If
        Next Node
    End Sub
@@ -325,7 +324,7 @@ Public Class clsWB
        mydoc.Load(clsGlobals.SysFolder & AName & ".xml")
        For Each Node In mydoc.DocumentElement
            If Node.Name = ATag Then
-               AArraylist.Add(Node.InnerXml.ToString)
+               AArraylist.Add(Node.InnerText.ToString)
            End If
        Next Node
    End Sub

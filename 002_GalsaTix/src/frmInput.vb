@@ -314,8 +314,10 @@ Public Class FrmInput
             Exit Sub
         End If
 
-        ' This is captured before DrillFolder changes, so it still names the folder being renamed.
+        ' These are captured before DrillFolder changes, so they still name the drill being renamed.
         activDrillDir = clsGlobals.activeDrillFolder
+        Dim activDrill As String = clsGlobals.DrillFolder
+        Dim activFile As String = clsGlobals.DrillFile
         clsGlobals.DrillFolder = myValue
         ' Here DrillFile includes .xml, while BohrungAdd stores the bare name and appends .xml
         ' itself.
@@ -327,6 +329,8 @@ Public Class FrmInput
                 Directory.Move(activDrillDir, newDirName)
             Else
                 Message(m_xmlressources.m_I_Row("Msg9"))
+                clsGlobals.DrillFolder = activDrill
+                clsGlobals.DrillFile = activFile
                 Exit Sub
             End If
 

@@ -143,7 +143,7 @@ Module modFrmControls1
     End Sub
     ''' <summary>
     ''' Trims the Text of every control in a panel, not only TextBoxes, so labels, buttons and combo
-    ''' boxes change too. Trim removes spaces only, not tabs.
+    ''' boxes change too; DateTimePickers keep their date. Trim removes spaces only, not tabs.
     ''' </summary>
     Public Sub TrimValueFromTextbox(ByVal AForm As Form)
         Dim ctrl As Control
@@ -153,7 +153,7 @@ Module modFrmControls1
             If TypeOf (ctrl) Is Panel Then
                 For Each ctrl1 In ctrl.Controls
 
-                    ctrl1.Text = Trim(ctrl1.Text)
+                    If Not TypeOf (ctrl1) Is DateTimePicker Then ctrl1.Text = Trim(ctrl1.Text)
 
                 Next
             End If
@@ -161,7 +161,7 @@ Module modFrmControls1
     End Sub
 
     ''' <summary>
-    ''' Trims the same controls as TrimValueFromTextbox.
+    ''' Trims the same controls as TrimValueFromTextbox, DateTimePickers included.
     ''' </summary>
     Public Sub TrimValueFromPanel(ByVal AForm As Form)
         Dim ctrl As Control

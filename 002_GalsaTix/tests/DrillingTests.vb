@@ -14,6 +14,9 @@ Public Class DrillingTests
         gen.txtXKoord.Text = "2577123,45"
         gen.txtYKoord.Text = "5620456,78"
         gen.txtBemerkung.Text = "Aue"
+        gen.txtBohrFirma.Text = "Bau&Co"
+        gen.pickerFrom.Value = New Date(2025, 12, 15)
+        gen.pickerTo.Value = New Date(2025, 12, 15)
         gen.btnFrmPrev.PerformClick()
         Assert.Empty(p.Messages)
         Dim xml As String = File.ReadAllText(Path.Combine(p.Root, "P1", "B1", "B1.xml"))
@@ -26,6 +29,20 @@ Public Class DrillingTests
         Assert.Equal("5620456,78", gen.txtYKoord.Text)
         Assert.Equal("Bonn", gen.txtOrt.Text)
         Assert.Equal("Aue", gen.txtBemerkung.Text)
+        Assert.Equal("Bau&Co", gen.txtBohrFirma.Text)
+        Assert.Equal(New Date(2025, 12, 15), gen.pickerFrom.Value)
+        Assert.Equal(New Date(2025, 12, 15), gen.pickerTo.Value)
+
+        ' A second new drilling of the run can be left too.
+        gen.btnFrmPrev.PerformClick()
+        Dim drill As FrmDrill = Program.OpenForm(Of FrmDrill)()
+        drill.btnLocationAdd.PerformClick()
+        Program.Enter("B2")
+        drill.lstBohrung.SelectedItem = "B2"
+        drill.btnFrmNext.PerformClick()
+        Program.OpenForm(Of FrmGenerals)().btnFrmNext.PerformClick()
+        Assert.Empty(p.Messages)
+        Assert.NotNull(Program.OpenForm(Of FrmLayer)())
         p.Quit()
     End Sub
 
@@ -33,14 +50,16 @@ Public Class DrillingTests
     Public Sub GeneralWordLists_PickNewValueOfferedAgainAndKill()
         Dim p As New Program("P1")
         Dim gen As FrmGenerals = p.OpenNewDrilling("B1")
-        Dim place As String = "Ort" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim place As String = "Ort&" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim stored As String = place.Replace("&", "&amp;")
         gen.txtOrt.Text = place
         gen.btnFrmPrev.PerformClick()
-        Assert.Contains(place, File.ReadAllText(Path.Combine(Program.SysFolder, "Ort.xml")))
+        Assert.Contains(stored, File.ReadAllText(Path.Combine(Program.SysFolder, "Ort.xml")))
 
-        Program.OpenForm(Of FrmDrill)().btnFrmNext.PerformClick()
-        gen = Program.OpenForm(Of FrmGenerals)()
-        gen.txtOrt.Text = String.Empty
+        ' The next start reads the word list.
+        p.Quit()
+        p = New Program("P1")
+        gen = p.OpenNewDrilling("B1")
         gen.btnWbOrt.PerformClick()
         Dim search As FrmSearch = Program.OpenForm(Of FrmSearch)()
         Assert.Contains(place, search.lstSearch.Items.Cast(Of String)())
@@ -54,7 +73,7 @@ Public Class DrillingTests
         search.btnKill.PerformClick()
         search.MenuItem3.PerformClick()
         Assert.False(search.BA(1))
-        Assert.DoesNotContain(place, File.ReadAllText(Path.Combine(Program.SysFolder, "Ort.xml")))
+        Assert.DoesNotContain(stored, File.ReadAllText(Path.Combine(Program.SysFolder, "Ort.xml")))
         p.Quit()
     End Sub
 

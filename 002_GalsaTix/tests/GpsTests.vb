@@ -9,7 +9,9 @@ Public Class GpsTests
 
     Private ReadOnly m_Settings As String = Path.Combine(Program.SysFolder, "SYGPS.xml")
     Private ReadOnly m_Saved As String = File.ReadAllText(m_Settings)
+    Private ReadOnly m_Clock As String = Path.GetTempFileName()
     Private m_Receiver As Process
+    Private m_Program As Program
 
     Public Sub Dispose() Implements IDisposable.Dispose
         File.WriteAllText(m_Settings, m_Saved)
@@ -24,19 +26,30 @@ Public Class GpsTests
         File.WriteAllText(m_Settings, m_Saved.Replace("/dev/ttyS0", port))
     End Sub
 
+    ''' <summary>Starts the receiver at a time, and the program with the clock stand-in writing to
+    ''' m_Clock; opens a new drilling and switches GPS on.</summary>
+    Private Function GpsOn(ByVal time As String) As FrmGenerals
+        StartReceiver("50.7347 7.0982 62.5 8 " & time)
+        Environment.SetEnvironmentVariable("COREDLL_CLOCK", m_Clock)
+        m_Program = New Program("P1")
+        Dim gen As FrmGenerals = m_Program.OpenNewDrilling("B1")
+        gen.mnuGPSOnOff.PerformClick()
+        Return gen
+    End Function
+
     <Fact>
-    Public Sub Settings_TypedPortAndStopBitsSavedAndReadAtNextStart()
+    Public Sub Settings_TypedPortBaudRateDataBitsAndStopBitsSavedAndReadAtNextStart()
         Dim p As New Program("P1")
         p.Main.m_Projekt.mnuGPSReciver.PerformClick()
         Dim gps As FrmGpsSettings = Program.OpenForm(Of FrmGpsSettings)()
         gps.cmbPort.Text = "/dev/ttyUSB3"
-        gps.cmbBaud.SelectedItem = "9600"
+        gps.cmbBaud.Text = "115200"
         gps.cmbPari.SelectedItem = "Ja"
-        gps.cmbDatabit.SelectedItem = "7"
+        gps.cmbDatabit.Text = "7"
         gps.cmbStopbit.SelectedItem = "1,5"
         gps.MenuItem2.PerformClick()
         Dim xml As String = File.ReadAllText(m_Settings)
-        For Each element As String In {"<Port>/dev/ttyUSB3<", "<Baudrate>9600<", "<Paritaet>1<", "<DatenBits>7<", "<StopBits>3<"}
+        For Each element As String In {"<Port>/dev/ttyUSB3<", "<Baudrate>115200<", "<Paritaet>1<", "<DatenBits>7<", "<StopBits>3<"}
             Assert.Contains(element, xml)
         Next
         p.Quit()
@@ -44,18 +57,13 @@ Public Class GpsTests
         p = New Program("P1")
         p.Main.m_Projekt.mnuGPSReciver.PerformClick()
         gps = Program.OpenForm(Of FrmGpsSettings)()
-        Assert.Equal({"/dev/ttyUSB3", "9600", "Ja", "7", "1,5"}, {gps.cmbPort.Text, gps.cmbBaud.Text, gps.cmbPari.Text, gps.cmbDatabit.Text, gps.cmbStopbit.Text})
+        Assert.Equal({"/dev/ttyUSB3", "115200", "Ja", "7", "1,5"}, {gps.cmbPort.Text, gps.cmbBaud.Text, gps.cmbPari.Text, gps.cmbDatabit.Text, gps.cmbStopbit.Text})
         p.Quit()
     End Sub
 
     <Fact>
     Public Sub Position_ShownFromTheSentencesAndClockSetToGpsTime()
-        StartReceiver("50.7347 7.0982 62.5 8 2026-06-30T09:15:00")
-        Dim clock As String = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("COREDLL_CLOCK", clock)
-        Dim p As New Program("P1")
-        Dim gen As FrmGenerals = p.OpenNewDrilling("B1")
-        gen.mnuGPSOnOff.PerformClick()
+        Dim gen As FrmGenerals = GpsOn("2026-06-30T09:15:00")
         Program.Pump(Function() gen.PgbSat.Value = 8)
         Assert.Equal("7° 5' 53"" E", gen.txtXKoord.Text)
         Assert.Equal("50° 44' 4"" N", gen.txtYKoord.Text)
@@ -66,11 +74,23 @@ Public Class GpsTests
 
         gen.btnSystime.PerformClick()
         ' 30 June lies in summer time: GPS time + 2 hours.
-        Assert.StartsWith("2026-06-30 11:15:0", File.ReadAllText(clock))
+        Assert.StartsWith("2026-06-30 11:15:", File.ReadAllText(m_Clock))
 
         gen.mnuGPSOnOff.PerformClick()
         Program.Pump(Function() Not gen.SerialPort1.IsOpen)
         Assert.False(gen.SerialPort1.IsOpen)
-        p.Quit()
+        m_Program.Quit()
+    End Sub
+
+    <Fact>
+    Public Sub Clock_OffsetCarriesIntoTheNextDay()
+        Dim gen As FrmGenerals = GpsOn("2026-12-24T23:30:00")
+        Program.Pump(Function() gen.btnSystime.Enabled)
+        gen.btnSystime.PerformClick()
+        ' 24 December lies in winter time: GPS time + 1 hour.
+        Assert.StartsWith("2026-12-25 00:30:", File.ReadAllText(m_Clock))
+        gen.mnuGPSOnOff.PerformClick()
+        Program.Pump(Function() Not gen.SerialPort1.IsOpen)
+        m_Program.Quit()
     End Sub
 End Class

@@ -5,6 +5,8 @@ Imports Xunit
 ' program's own forms.
 Public Class LibraryTests
 
+    Private Const Overwrite As String = "Eine Datei mit dem angegebenen Namen ist bereits vorhanden. Möchten sie die Datei ersetzen?"
+
     Private Shared Function Graphics(ByVal p As Program) As String
         Return Path.Combine(p.Root, "P1", "B1", "Grafik")
     End Function
@@ -34,6 +36,9 @@ Public Class LibraryTests
         Dim paint As MyPaint.Paint = Program.OpenForm(Of MyPaint.Paint)()
         Drag(paint.drawWindow, 10, 10, 100, 10)
         paint.SaveBimap("skizze")
+        p.Answer(DialogResult.Yes)
+        paint.SaveBimap("skizze")
+        Assert.Equal({Overwrite}, p.Messages)
         Dim file As String = Path.Combine(Graphics(p), "skizze.bmp")
         Using b As New Bitmap(file)
             Assert.Equal(Color.Black.ToArgb(), b.GetPixel(50, 10).ToArgb())
@@ -52,17 +57,20 @@ Public Class LibraryTests
             root.Expand()
             loader.TreeView1.SelectedNode = root.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Grafik")
             loader.mnuLoad.PerformClick()
+            paint = Program.OpenForm(Of MyPaint.Paint)()
+            Raise(paint.pRed, "OnClick", EventArgs.Empty)
+            Drag(paint.drawWindow, 10, 30, 100, 30)
+            paint.cmuItemSave.PerformClick()
+            Using b As New Bitmap(file)
+                Assert.Equal(Color.Black.ToArgb(), b.GetPixel(50, 10).ToArgb())
+                Assert.Equal(Color.Red.ToArgb(), b.GetPixel(50, 30).ToArgb())
+            End Using
+            p.Answer(DialogResult.Yes)
+            paint.SaveBimap("skizze")
+            Assert.Equal({Overwrite, Overwrite}, p.Messages)
         Finally
             Environment.CurrentDirectory = working
         End Try
-        paint = Program.OpenForm(Of MyPaint.Paint)()
-        Raise(paint.pRed, "OnClick", EventArgs.Empty)
-        Drag(paint.drawWindow, 10, 30, 100, 30)
-        paint.cmuItemSave.PerformClick()
-        Using b As New Bitmap(file)
-            Assert.Equal(Color.Black.ToArgb(), b.GetPixel(50, 10).ToArgb())
-            Assert.Equal(Color.Red.ToArgb(), b.GetPixel(50, 30).ToArgb())
-        End Using
         p.Quit()
     End Sub
 

@@ -9,7 +9,7 @@ Public Class ProjectTests
     Public Sub Start_LoadsWordListsWithProgressThenListsProjects()
         Dim p As New Program("P2", "P1")
         Assert.Equal("Alle Wörterbücher wurden erfolgreich geladen", p.Main.lblLoad.Text)
-        Assert.True(p.Main.ProgressBar1.Value > 0)
+        Assert.Equal(p.Main.ProgressBar1.Maximum, p.Main.ProgressBar1.Value)
         Assert.False(p.Main.Visible)
         Assert.Equal({"P1", "P2"}, p.Main.m_Projekt.lstProjekt.Items.Cast(Of String)())
         p.Quit()
@@ -77,6 +77,10 @@ Public Class ProjectTests
         Assert.Equal(newRoot, clsGlobals.RootFolder)
         Assert.True(Directory.Exists(Path.Combine(target, "GeODinPrj")))
         Assert.Contains(newRoot, File.ReadAllText(Path.Combine(Program.SysFolder, "SYROOT.xml")))
+        Assert.Empty(prj.lstProjekt.Items)
+        prj.btnPrjAdd.PerformClick()
+        Program.Enter("P5")
+        Assert.True(Directory.Exists(Path.Combine(target, "GeODinPrj", "P5")))
         p.Quit()
     End Sub
 
@@ -95,6 +99,8 @@ Public Class ProjectTests
 
         drill.lstBohrung.SelectedItem = "B7"
         drill.mnuIRename.PerformClick()
+        Program.Enter("B1")
+        Assert.Single(p.Messages)
         Program.Enter("B9")
         Assert.True(Directory.Exists(Path.Combine(folder, "B1")))
         Assert.False(Directory.Exists(Path.Combine(folder, "B7")))

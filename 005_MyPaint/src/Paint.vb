@@ -363,8 +363,9 @@ Public Class Paint
         If AFileName = String.Empty Then Exit Sub
         ' MyPfad is concatenated directly with the name, so it must end with a path separator. For
         ' example, "\Skizzen\" and "a" give "\Skizzen\a.bmp".
-        ' GDI+ ignores MONO_IOMAP, so its paths take "/", which Windows reads as well.
-        If System.IO.File.Exists(Me.MyPfad & AFileName & ".bmp") = False Then
+        ' GDI+ ignores MONO_IOMAP, and Mono maps no relative path written with "\", so these paths
+        ' take "/", which Windows reads as well.
+        If System.IO.File.Exists((Me.MyPfad & AFileName & ".bmp").Replace("\", "/")) = False Then
             bmp.Save((Me.MyPfad & AFileName & ".bmp").Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
             m_saved = False
         Else
