@@ -1625,11 +1625,11 @@ Public Class GeODinObject
       actGeODin2Top = GetForegroundWindow()
 
       If RegHandle > 0 Then
-        ' A registered handle means the program is running; either way the class registered under
-        ' the ProgID is made.
-        _ComObject = CType(Activator.CreateInstance(TypeFromProgID(mcObjectName)), geodin.GeODinApplication)
+        ' A registered handle means attach to the running instance; otherwise a new server process
+        ' is started.
+        _ComObject = CType(GetObject("", mcObjectName), geodin.GeODinApplication)
       Else
-        _ComObject = CType(Activator.CreateInstance(TypeFromProgID(mcObjectName)), geodin.GeODinApplication)
+        _ComObject = CType(CreateObject(mcObjectName), geodin.GeODinApplication)
       End If
 
       ' Wait for GrafikGoodies ?! -
