@@ -65,6 +65,7 @@ Public Class ExtensionTests
 
             Assert.Equal(other, GeODinModule.gGeODin.CurrentCulture.Name)
             Assert.Equal(other, Registry.GetValue(SettingsKey, "Language", Nothing))
+            Assert.Equal(If(other = "de", "Datenbank hinzufügen", "Add database"), GeODinModule.gGeODin.GetResTerm("dbsTNodeAdd"))
             Assert.Equal(250, GeODinModule.gGeODin.App.ComTimeOut)
             Assert.Equal(folder, GeODinModule.gGeODin.RootDir)
             Assert.True(app.MxDocument.IsDirty)

@@ -13,6 +13,8 @@ Friend Module HostHelper
 
     ''' <summary>Starts the extension and enables it, as the host does.</summary>
     Public Function StartHost() As MxApplication
+        ' The extension starts in the thread's language; the tests' texts are English.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Dim app As New MxApplication
         Dim ext As New GeODinExtension
         app.Extensions.Add(ext)
