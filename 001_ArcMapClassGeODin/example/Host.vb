@@ -25,8 +25,15 @@ Public Class Host
     Private mTool As BaseTool
     Private mExtension As IExtensionConfig
 
+    ''' <summary>ArcMap's process has no managed entry assembly, so the plug-in's My.Application
+    ''' reads the plug-in itself; the window runs in an application domain of its own, which has
+    ''' none either.</summary>
     <STAThread()>
     Public Shared Sub Main()
+        AppDomain.CreateDomain("ArcMap", Nothing, AppDomain.CurrentDomain.SetupInformation).DoCallBack(AddressOf Run)
+    End Sub
+
+    Private Shared Sub Run()
         Application.EnableVisualStyles()
         Application.Run(New Host)
     End Sub
@@ -128,7 +135,11 @@ Public Class Host
         mLayers.Items.Clear()
         For Each lLayer In mApp.MxDocument.Map.LayerList
             Dim lClass = TryCast(CType(lLayer, IFeatureLayer).FeatureClass, ESRI.ArcGIS.Geodatabase.FeatureClass)
-            mLayers.Items.Add(String.Format("{0} ({1})", lLayer.Name, If(lClass Is Nothing, 0, lClass.Rows.Count)))
+            If lClass Is Nothing Then
+                mLayers.Items.Add(String.Format("{0} (0)", lLayer.Name))
+            Else
+                mLayers.Items.Add(String.Format("{0} ({1}, {2})", lLayer.Name, lClass.Rows.Count, lClass.SpatialReference.Name))
+            End If
         Next
     End Sub
 

@@ -216,8 +216,10 @@ Public Class GeODinDatabase
             Try
                 Select Case True
                     Case e.ChangedItem.Label = "Spatial Reference"
-                        ' Spatial references are compared by content; other values with <>.
-                        newValue = Not ArcMapClassGeODin.Fg.ArcObjectsLib.CompareSpatialReferences(e.OldValue, e.ChangedItem.Value)
+                        ' Spatial references are compared by content; other values with <>. Mono's
+                        ' grid hands the new value as OldValue too, so the edit is compared with the
+                        ' database's value, of which the page holds a copy until Apply.
+                        newValue = Not ArcMapClassGeODin.Fg.ArcObjectsLib.CompareSpatialReferences(_ObjTag.SpatialReference, e.ChangedItem.Value)
                     Case Else
                         newValue = (e.OldValue <> e.ChangedItem.Value)
                 End Select

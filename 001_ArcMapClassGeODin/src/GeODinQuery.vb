@@ -302,8 +302,10 @@ Partial Public Class GeODinQuery
                 Select Case e.ChangedItem.Label
                     Case "Spatial Reference"
                         ' The editor returns a new object, so spatial references are compared by
-                        ' content. Comparing references would report every edit as a change.
-                        ChangedVar = Not Fg.ArcObjectsLib.CompareSpatialReferences(e.OldValue, e.ChangedItem.Value)
+                        ' content. Comparing references would report every edit as a change. Mono's
+                        ' grid hands the new value as OldValue too, so the edit is compared with the
+                        ' query's value, of which the page holds a copy until Apply.
+                        ChangedVar = Not Fg.ArcObjectsLib.CompareSpatialReferences(Me._ObjTag.SpatialReference, e.ChangedItem.Value)
                     Case Else
                         ChangedVar = e.OldValue <> e.ChangedItem.Value
                 End Select

@@ -200,10 +200,21 @@ Public Class DatabaseTests
         Dim settings = CType(GeODinModule.gGeODin.FrmProp.PropGrid.SelectedObject, GeODinDatabase.Settings)
         Assert.Equal(Demo, settings.Name)
 
-        Dim reference As New ESRI.ArcGIS.Geometry.UnknownCoordinateSystemClass
+        ' The spatial reference dialog's choice goes into the grid, which (under Mono) reports
+        ' the new value as the old one too; Apply is enabled and applies it.
+        Dim grid As PropertyGrid = GeODinModule.gGeODin.FrmProp.PropGrid
+        Dim root As GridItem = grid.SelectedGridItem
+        While root.Parent IsNot Nothing
+            root = root.Parent
+        End While
+        Dim item As GridItem = root.GridItems.Cast(Of GridItem)().SelectMany(Function(c) c.GridItems.Cast(Of GridItem)()).First(Function(i) i.Label = "Spatial Reference")
+        Dim reference = ESRI.ArcGIS.CatalogUI.SpatialReferenceDialogClass.Systems(2)
         settings.SpatialReference = reference
-        settings.Apply()
+        Raise(grid, "OnPropertyValueChanged", New PropertyValueChangedEventArgs(item, reference))
+        Assert.True(GeODinModule.gGeODin.FrmProp.BtnApply.Enabled)
+        GeODinModule.gGeODin.FrmProp.BtnApply.PerformClick()
         Assert.True(CType(db.SpatialReference, ESRI.ArcGIS.esriSystem.IClone).IsEqual(reference))
         Assert.NotSame(reference, db.SpatialReference)
+        Assert.Equal(reference.Name, AddBoreholes(window).SpatialReference.Name)
     End Sub
 End Class

@@ -191,11 +191,31 @@ Namespace ESRI.ArcGIS.CatalogUI
         Function DoModalEdit(ByVal spatialReference As ISpatialReference, ByVal isNewSR As Boolean, ByVal noModifyXY As Boolean, ByVal noModifyZ As Boolean, ByVal noModifyM As Boolean, ByVal showXYTolerances As Boolean, ByVal showZTolerances As Boolean, ByVal showMTolerances As Boolean, ByVal hWnd As Integer) As ISpatialReference
     End Interface
 
-    ''' <summary>Hands the spatial reference back unchanged.</summary>
+    ''' <summary>The spatial reference dialog: offers a few real coordinate systems by name and
+    ''' code, the given one chosen, and hands back the one the user chose (Cancel: Nothing).</summary>
     Public Class SpatialReferenceDialogClass
         Implements ISpatialReferenceDialog2
+
+        Public Shared ReadOnly Systems As CoordinateSystem() = {
+            New GeographicCoordinateSystemClass("WGS 84", 4326),
+            New ProjectedCoordinateSystemClass("ETRS89 / UTM zone 32N", 25832, New GeographicCoordinateSystemClass("ETRS89", 4258)),
+            New ProjectedCoordinateSystemClass("DHDN / 3-degree Gauss-Kruger zone 2", 31466, New GeographicCoordinateSystemClass("DHDN", 4314))}
+
         Public Function DoModalEdit(ByVal spatialReference As ISpatialReference, ByVal isNewSR As Boolean, ByVal noModifyXY As Boolean, ByVal noModifyZ As Boolean, ByVal noModifyM As Boolean, ByVal showXYTolerances As Boolean, ByVal showZTolerances As Boolean, ByVal showMTolerances As Boolean, ByVal hWnd As Integer) As ISpatialReference Implements ISpatialReferenceDialog2.DoModalEdit
-            Return spatialReference
+            Using lDialog As New Form With {.Text = "Spatial Reference Properties", .ClientSize = New Size(360, 180), .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent}
+                Dim lList As New ListBox With {.Dock = DockStyle.Fill}
+                lList.Items.AddRange(Systems.Select(Function(s) String.Format("{0} ({1})", s.Name, s.Code)).ToArray())
+                lList.SelectedIndex = Array.FindIndex(Systems, Function(s) s.Name = spatialReference.Name)
+                Dim lOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Right}
+                Dim lCancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Dock = DockStyle.Right}
+                Dim lButtons As New Panel With {.Dock = DockStyle.Bottom, .Height = 28}
+                lButtons.Controls.AddRange(New Control() {lOK, lCancel})
+                lDialog.Controls.AddRange(New Control() {lList, lButtons})
+                lDialog.AcceptButton = lOK
+                lDialog.CancelButton = lCancel
+                If lDialog.ShowDialog() <> DialogResult.OK OrElse lList.SelectedIndex < 0 Then Return Nothing
+                Return CType(Systems(lList.SelectedIndex).Clone(), ISpatialReference)
+            End Using
         End Function
     End Class
 End Namespace

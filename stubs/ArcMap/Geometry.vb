@@ -55,14 +55,23 @@ Namespace ESRI.ArcGIS.Geometry
         Sub SetDefaultZResolution()
     End Interface
 
-    ''' <summary>A coordinate system that is known by its name only.</summary>
+    ''' <summary>What the stand-in's coordinate systems share: a system is told by its name, and
+    ''' has a code where it is a known one.</summary>
     <Serializable()>
-    Public Class UnknownCoordinateSystemClass
-        Implements IUnknownCoordinateSystem, IClone, IControlPrecision2, ISpatialReferenceResolution
+    Public MustInherit Class CoordinateSystem
+        Implements ISpatialReference3, IClone, IControlPrecision2, ISpatialReferenceResolution
 
-        Public Overridable ReadOnly Property Name As String Implements ISpatialReference.Name
+        Private ReadOnly mName As String
+        Public ReadOnly Code As Integer
+
+        Protected Sub New(ByVal aName As String, ByVal aCode As Integer)
+            mName = aName
+            Code = aCode
+        End Sub
+
+        Public ReadOnly Property Name As String Implements ISpatialReference.Name
             Get
-                Return "Unknown"
+                Return mName
             End Get
         End Property
 
@@ -108,6 +117,48 @@ Namespace ESRI.ArcGIS.Geometry
 
         Public Sub SetDefaultZResolution() Implements ISpatialReferenceResolution.SetDefaultZResolution
         End Sub
+    End Class
+
+    ''' <summary>A coordinate system that is known by its name only.</summary>
+    <Serializable()>
+    Public Class UnknownCoordinateSystemClass
+        Inherits CoordinateSystem
+        Implements IUnknownCoordinateSystem
+
+        Public Sub New()
+            MyBase.New("Unknown", 0)
+        End Sub
+    End Class
+
+    ''' <summary>A geographic coordinate system (latitude and longitude on a datum).</summary>
+    <Serializable()>
+    Public Class GeographicCoordinateSystemClass
+        Inherits CoordinateSystem
+        Implements IGeographicCoordinateSystem2
+
+        Public Sub New(ByVal aName As String, ByVal aCode As Integer)
+            MyBase.New(aName, aCode)
+        End Sub
+    End Class
+
+    ''' <summary>A projected coordinate system on its geographic one.</summary>
+    <Serializable()>
+    Public Class ProjectedCoordinateSystemClass
+        Inherits CoordinateSystem
+        Implements IProjectedCoordinateSystem5
+
+        Private ReadOnly mGeographic As IGeographicCoordinateSystem2
+
+        Public Sub New(ByVal aName As String, ByVal aCode As Integer, ByVal aGeographic As IGeographicCoordinateSystem2)
+            MyBase.New(aName, aCode)
+            mGeographic = aGeographic
+        End Sub
+
+        Public ReadOnly Property GeographicCoordinateSystem As IGeographicCoordinateSystem2 Implements IProjectedCoordinateSystem5.GeographicCoordinateSystem
+            Get
+                Return mGeographic
+            End Get
+        End Property
     End Class
 
     Public Interface IGeoTransformation

@@ -10,38 +10,46 @@ Imports ESRI.ArcGIS.Geodatabase
 Imports ESRI.ArcGIS.Geometry
 
 Namespace ESRI.ArcGIS.Framework
-    ''' <summary>A dockable window: the host shows its definition, a control, as a page of its dock site.</summary>
+    ''' <summary>A dockable window: the host shows its definition, a control, under its caption on
+    ''' its dock site, one above the other with the site's other shown windows.</summary>
     Public Class DockableWindow
         Implements IDockableWindow
 
         Public ReadOnly Definition As IDockableWindowDef
-        Private ReadOnly mSite As TabControl
-        Private mPage As TabPage
+        Private ReadOnly mSite As Panel
+        Private mFrame As GroupBox
 
-        Public Sub New(ByVal aDefinition As IDockableWindowDef, ByVal aSite As TabControl)
+        Public Sub New(ByVal aDefinition As IDockableWindowDef, ByVal aSite As Panel)
             Definition = aDefinition
             mSite = aSite
         End Sub
 
         Public Sub Show(ByVal Show As Boolean) Implements IDockableWindow.Show
-            If mPage Is Nothing Then
-                mPage = New TabPage(Definition.Caption)
+            If mFrame Is Nothing Then
+                mFrame = New GroupBox With {.Text = Definition.Caption}
                 Dim lControl As Control = CType(Definition, Control)
                 lControl.Dock = DockStyle.Fill
-                mPage.Controls.Add(lControl)
+                mFrame.Controls.Add(lControl)
             End If
             If Show Then
-                If Not IsVisible() Then mSite.TabPages.Add(mPage)
-                mSite.SelectedTab = mPage
+                If Not IsVisible() Then mSite.Controls.Add(mFrame)
             Else
-                mSite.TabPages.Remove(mPage)
+                mSite.Controls.Remove(mFrame)
             End If
-            mSite.Visible = mSite.TabPages.Count > 0
+            mSite.Visible = mSite.Controls.Count > 0
         End Sub
 
         Public Function IsVisible() As Boolean Implements IDockableWindow.IsVisible
-            Return mPage IsNot Nothing AndAlso mSite.TabPages.Contains(mPage)
+            Return mFrame IsNot Nothing AndAlso mSite.Controls.Contains(mFrame)
         End Function
+
+        ''' <summary>Gives each shown window of the site an equal share of its height.</summary>
+        Public Shared Sub Arrange(ByVal aSite As Panel)
+            Dim lHeight As Integer = aSite.ClientSize.Height \ Math.Max(1, aSite.Controls.Count)
+            For i As Integer = 0 To aSite.Controls.Count - 1
+                aSite.Controls(i).SetBounds(0, i * lHeight, aSite.ClientSize.Width, lHeight)
+            Next
+        End Sub
     End Class
 
     Public Class CommandItem
@@ -155,9 +163,13 @@ Namespace ESRI.ArcGIS.ArcMapUI
         Public ReadOnly MxDocument As New MxDocument
         Public ReadOnly Extensions As New List(Of IExtension)
         Public ReadOnly DockableWindows As New Dictionary(Of Guid, DockableWindow)
-        ''' <summary>Where the dockable windows are shown, as pages.</summary>
-        Public ReadOnly DockSite As New TabControl With {.Dock = DockStyle.Right, .Width = 320, .Visible = False}
+        ''' <summary>Where the dockable windows are shown, one above the other.</summary>
+        Public ReadOnly DockSite As New Panel With {.Dock = DockStyle.Right, .Width = 320, .Visible = False}
         Private ReadOnly mSelectionEnvironment As New SelectionEnvironment
+
+        Public Sub New()
+            AddHandler DockSite.Layout, Sub() DockableWindow.Arrange(DockSite)
+        End Sub
 
         Public ReadOnly Property Document As IDocument Implements IApplication.Document
             Get
@@ -226,9 +238,10 @@ Namespace ESRI.ArcGIS.Carto
 
     ''' <summary>A feature layer: its class, selection, extensions and display field.</summary>
     Public Class FeatureLayer
-        Implements IFeatureLayer2, ILayer2, IFeatureSelection, ILayerExtensions, IDisplayString, ILayerGeneralProperties
+        Implements IFeatureLayer2, ILayer2, IFeatureSelection, ILayerExtensions, IDisplayString, ILayerGeneralProperties, IGeoDataset
 
         Private mFeatureClass As IFeatureClass
+        Private mSpatialReference As ISpatialReference
         Private mSelectionSet As ISelectionSet
         Private ReadOnly mExtensions As New List(Of Object)
 
@@ -249,7 +262,15 @@ Namespace ESRI.ArcGIS.Carto
 
         Public WriteOnly Property SpatialReference As ISpatialReference Implements IFeatureLayer.SpatialReference, ILayer2.SpatialReference
             Set(ByVal value As ISpatialReference)
+                mSpatialReference = value
             End Set
+        End Property
+
+        ''' <summary>The layer's spatial reference: the one set, or else its feature class's.</summary>
+        Private ReadOnly Property GeoSpatialReference As ISpatialReference Implements IGeoDataset.SpatialReference
+            Get
+                Return If(mSpatialReference, CType(mFeatureClass, IGeoDataset).SpatialReference)
+            End Get
         End Property
 
         Public Property SelectionSet As ISelectionSet Implements IFeatureSelection.SelectionSet
