@@ -16,9 +16,8 @@ Public Class DatabaseTests
 
     ''' <summary>Takes back the registrations the tests made in the user's registry.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each name As String In {Demo, "geodin login"}
-            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\GeODin-System\Database\" & name, False)
-        Next
+        UnregisterDatabase(Demo)
+        UnregisterDatabase("geodin login")
     End Sub
 
     ''' <summary>Runs SQL on the demo database directly, with its values as parameters.</summary>

@@ -26,9 +26,16 @@ Friend Module HostHelper
     ''' <summary>Registers the demo database under the name (Mono keeps registry names in lower
     ''' case), with the test credentials in the connection string or without them.</summary>
     Public Sub RegisterDatabase(ByVal name As String, ByVal withCredentials As Boolean)
-        Registry.SetValue("HKEY_CURRENT_USER\Software\GeODin-System\Database\" & name, "ADOConnection",
+        Registry.SetValue("HKEY_CURRENT_USER\" & DatabaseKey & name, "ADOConnection",
                           DbServer & If(withCredentials, ";Persist Security Info=True;User ID=" & DbUser & ";Password=" & DbPassword, ""))
     End Sub
+
+    ''' <summary>Takes back a registration that RegisterDatabase made.</summary>
+    Public Sub UnregisterDatabase(ByVal name As String)
+        Registry.CurrentUser.DeleteSubKeyTree(DatabaseKey & name, False)
+    End Sub
+
+    Private Const DatabaseKey As String = "Software\GeODin-System\Database\"
 
     ''' <summary>Puts a registry value back as it was before a test (Nothing: there was none).</summary>
     Public Sub RestoreValue(ByVal key As String, ByVal name As String, ByVal value As Object)
