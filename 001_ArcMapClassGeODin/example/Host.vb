@@ -35,6 +35,8 @@ Public Class Host
 
     Private Shared Sub Run()
         Application.EnableVisualStyles()
+        ' As ArcMap, the host shows an error from a plug-in's window and goes on.
+        AddHandler Application.ThreadException, Sub(s, e) MessageBox.Show(e.Exception.Message, "ArcMap", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Application.Run(New Host)
     End Sub
 

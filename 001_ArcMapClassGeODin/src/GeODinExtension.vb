@@ -272,9 +272,10 @@ Partial Public Class GeODinExtension
             End If
 
             If ObjFullAF.ToLower() <> _ObjTag._GeODinAF.ToLower Then
-                _ObjTag._GeODinAF = ObjFullAF
-                ' Keeps the configuration's folder in step with the document value.
+                ' The configuration reads the folder's geodin.ini first; the document value follows
+                ' only a folder it could read, so a refused folder leaves both as they were.
                 _ObjTag.INI.GeODinAFolder = ObjFullAF
+                _ObjTag._GeODinAF = ObjFullAF
 
                 _ObjTag.SetDirty()
             End If

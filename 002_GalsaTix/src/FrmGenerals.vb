@@ -712,19 +712,25 @@ Public Class FrmGenerals
         Dim st As New SYSTEMTIME
         ' setTime stores only the two-digit year from the date field, so 2000 is added here. A
         ' year field of 94 becomes 2094.
-        Dim local As New Date(2000 + CInt(nsd.year), nsd.month, nsd.day, nsd.hour, 0, 0)
-        ' Hour offset applied to the GPS hour: summer time from 21 March to 21 October. It
-        ' carries into the day, month and year.
-        If (nsd.month > 3 Or (nsd.month = 3 And nsd.day >= 21)) And (nsd.month < 10 Or (nsd.month = 10 And nsd.day <= 21)) Then
-            local = local.AddHours(2)
-        Else
-            local = local.AddHours(1)
-        End If
-        st.year = CShort(local.Year)
-        st.month = CShort(local.Month)
+        st.year = CShort(2000 + CInt(nsd.year))
+        st.month = nsd.month
         st.dayOfWeek = nsd.dayOfWeek
-        st.day = CShort(local.Day)
-        st.hour = CShort(local.Hour)
+        st.day = nsd.day
+        ' Hour offset applied to the GPS hour: summer time from 21 March to 21 October.
+        If (nsd.month > 3 Or (nsd.month = 3 And nsd.day >= 21)) And (nsd.month < 10 Or (nsd.month = 10 And nsd.day <= 21)) Then
+            st.hour = CShort(nsd.hour + 2)
+        Else
+            st.hour = CShort(nsd.hour + 1)
+        End If
+        ' An hour past 23 carries into the day, month and year. Before the first fix the fields
+        ' go to SetLocalTime as they stand.
+        If st.hour > 23 Then
+            Dim local As Date = New Date(st.year, st.month, st.day).AddHours(st.hour)
+            st.year = CShort(local.Year)
+            st.month = CShort(local.Month)
+            st.day = CShort(local.Day)
+            st.hour = CShort(local.Hour)
+        End If
         st.minute = nsd.minute
         st.second = nsd.second
         st.milliseconds = nsd.milliseconds

@@ -85,10 +85,13 @@ Public Class GpsTests
     <Fact>
     Public Sub Clock_OffsetCarriesIntoTheNextDay()
         Dim gen As FrmGenerals = GpsOn("2026-12-24T23:30:00")
+        ' The clock icon before the first fix hands the unset fields on; the form stays.
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(gen.PictureBox1, {EventArgs.Empty})
+        Assert.False(gen.IsDisposed)
         Program.Pump(Function() gen.btnSystime.Enabled)
         gen.btnSystime.PerformClick()
         ' 24 December lies in winter time: GPS time + 1 hour.
-        Assert.StartsWith("2026-12-25 00:30:", File.ReadAllText(m_Clock))
+        Assert.StartsWith("2026-12-25 00:30:", File.ReadAllLines(m_Clock).Last())
         gen.mnuGPSOnOff.PerformClick()
         Program.Pump(Function() Not gen.SerialPort1.IsOpen)
         m_Program.Quit()
