@@ -86,7 +86,7 @@ Public Class GpsTests
     Public Sub Clock_OffsetCarriesIntoTheNextDay()
         Dim gen As FrmGenerals = GpsOn("2026-12-24T23:30:00")
         ' The clock icon before the first fix hands the unset fields on; the form stays.
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(gen.PictureBox1, {EventArgs.Empty})
+        Raise(gen.PictureBox1, "OnClick", EventArgs.Empty)
         Assert.False(gen.IsDisposed)
         Program.Pump(Function() gen.btnSystime.Enabled)
         gen.btnSystime.PerformClick()

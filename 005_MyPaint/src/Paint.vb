@@ -365,14 +365,15 @@ Public Class Paint
         ' example, "\Skizzen\" and "a" give "\Skizzen\a.bmp".
         ' GDI+ ignores MONO_IOMAP, and Mono maps no relative path written with "\", so these paths
         ' take "/", which Windows reads as well.
-        If System.IO.File.Exists((Me.MyPfad & AFileName & ".bmp").Replace("\", "/")) = False Then
-            bmp.Save((Me.MyPfad & AFileName & ".bmp").Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
+        Dim file As String = (Me.MyPfad & AFileName & ".bmp").Replace("\", "/")
+        If System.IO.File.Exists(file) = False Then
+            bmp.Save(file, System.Drawing.Imaging.ImageFormat.Bmp)
             m_saved = False
         Else
 
             Dim result As DialogResult = MessageBox.Show(message, Me.Caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
             If result = DialogResult.Yes Then
-                bmp.Save((Me.MyPfad & AFileName & ".bmp").Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
+                bmp.Save(file, System.Drawing.Imaging.ImageFormat.Bmp)
                 m_saved = False
             Else
                 ' Declining the overwrite reopens the name dialog. That dialog calls back into
