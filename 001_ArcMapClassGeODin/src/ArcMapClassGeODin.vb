@@ -260,7 +260,7 @@ Public NotInheritable Class GeODinCommandApp
             If (Not m_ExtConfig Is Nothing) Then
                 ' Unlike GeODinCommand, this check has no side effect on the explorer window.
                 If m_ExtConfig.State = esriExtensionState.esriESEnabled Then
-                    Return True
+                    Return m_enabled
                 End If
             End If
             Return False
