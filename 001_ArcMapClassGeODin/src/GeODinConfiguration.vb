@@ -36,8 +36,8 @@ Public Class GeODinConfiguration
 				GeODinIniFileName = System.IO.Path.Combine(value, "geodin.ini")
 				GeODinIniText = Me.ReadAllText(GeODinIniFileName)
 				'Neue Datei?
-				_GeODinIniAltered = Not ((_GeODinAFolder = GeODinIniFileName) _
-					AndAlso (_GeODinIniText <> GeODinIniText))
+				_GeODinIniAltered = Not ((_GeODinAFolder = value) _
+					AndAlso (_GeODinIniText = GeODinIniText))
 				' Folder and text are stored only after the read succeeds, so a failed read keeps
 				' the earlier state.
 				_GeODinAFolder = value
@@ -82,7 +82,7 @@ Public Class GeODinConfiguration
 				Loop
 
 				For Each db As String In DBList
-					eRe = "(^|\r\n)\[" & db & "\](?<sec>[\s\S]*?)(\r\n\[|$)"
+					eRe = "(^|\r\n)\[" & Regex.Escape(db) & "\](?<sec>[\s\S]*?)(\r\n\[|$)"
 					eMatch = Regex.Match(_GeODinIniText, eRe, RegexOptions.IgnoreCase Or RegexOptions.Compiled)
 					' For example, "Boreholes" becomes "Boreholes.ini" in the program folder.
 					Dim GeODinDBIni As String = Path.Combine(_GeODinAFolder, Path.ChangeExtension(db, "ini"))
@@ -124,7 +124,7 @@ Public Class GeODinConfiguration
 		Dim FileBuf(4) As Byte
 
 		'Fill the file head into the buffer
-		Dim fs As New FileStream(FileName, FileMode.Open)
+		Dim fs As New FileStream(FileName, FileMode.Open, FileAccess.Read)
 		fs.Read(FileBuf, 0, 4)
 		fs.Close()
 
