@@ -800,7 +800,7 @@ Public Class GeODinDatabase
         If (stmp And EnumState.DbsOpen) Then ConnectionInitialize()
         If (stmp And EnumState.DbsFailure) Then
             ConnectionDispose()
-            _State = _State And EnumState.DbsFailure
+            _State = _State Or EnumState.DbsFailure
         End If
 
     End Sub
@@ -1366,11 +1366,11 @@ Public Class GeODinDatabase
                 End If
 
             End While
-            r.Dispose()
-            cmd.Dispose()
         Catch ex As Exception
             '' Datenbank ist kein GeODin-Projekt - Table unbenannt oder
         Finally
+            If (Not r Is Nothing) Then r.Dispose()
+            If (Not cmd Is Nothing) Then cmd.Dispose()
         End Try
 
     End Sub
