@@ -14,6 +14,7 @@ Friend Class GeODinGenType
     Public Overloads Function Equals(ByVal other As GeODinGenType) As Boolean Implements IEquatable(Of GeODinGenType).Equals
 
         ' Name and Opt are payload and never affect equality.
+        If other Is Nothing Then Return False
         If Kind = other.Kind And Desc = other.Desc Then
 
             Return True
@@ -30,8 +31,7 @@ Friend Class GeODinGenType
         If obj Is Nothing Then Return MyBase.Equals(obj)
 
         If Not (TypeOf obj Is GeODinGenType) Then
-            Throw New InvalidCastException( _
-                "The 'obj' argument is not a GeODinGenType object.")
+            Return False
         Else
             Return Equals(DirectCast(obj, GeODinGenType))
         End If
@@ -47,12 +47,13 @@ Friend Class GeODinGenType
 
     ' Equality Operator...
     Public Shared Operator =(ByVal GenType1 As GeODinGenType, ByVal GenType2 As GeODinGenType) As Boolean
+        If GenType1 Is Nothing Then Return GenType2 Is Nothing
         Return GenType1.Equals(GenType2)
     End Operator
 
     'InEquality Operator...
     Public Shared Operator <>(ByVal GenType1 As GeODinGenType, ByVal GenType2 As GeODinGenType) As Boolean
-        Return Not GenType1.Equals(GenType2)
+        Return Not (GenType1 = GenType2)
     End Operator
 
     'constructor...
