@@ -656,7 +656,8 @@ Public Class GeODinObject
         lOutSizeDlg.Help.HelpNamespace = GeODinModule.gGeODin.GetResHelp()
 
         lOutSizeDlg.Text = GeODinModule.gGeODin.GetResTitle(, Text)
-        lOutSizeDlg.Icon = Drawing.Icon.FromHandle(My.Resources.cmdComToolSelection_16.GetHicon)
+        Dim lHIcon As IntPtr = My.Resources.cmdComToolSelection_16.GetHicon
+        lOutSizeDlg.Icon = Drawing.Icon.FromHandle(lHIcon)
         lOutSizeDlg.ShowIcon = True
 
         lOutSizeDlg.Tag = Me
@@ -666,11 +667,13 @@ Public Class GeODinObject
         lOutSizeDlg.Left = lFormBounds.Left
         lOutSizeDlg.Top = lFormBounds.Top
 
-        If Not lOutSizeDlg.ShowDialog = DialogResult.OK Then
+        Dim lDlgResult As DialogResult = lOutSizeDlg.ShowDialog
+        lOutSizeDlg.Dispose()
+        DestroyIcon(lHIcon)
+
+        If Not lDlgResult = DialogResult.OK Then
           Throw New ApplicationException("Exception Occured")
         End If
-
-        lOutSizeDlg.Dispose()
 
         ' mTmpDir starts as "#", so each run creates its own random folder under TempPath. An
         ' empty value would make GetImage return the ProduceData result instead of a file path.
@@ -684,9 +687,9 @@ Public Class GeODinObject
         mCnt = 0
 
         ' The template keeps literal {0}, {1} and {2} placeholders, which GetImage fills with
-        ' String.Format per key as InvID, output file and hash. Any brace in the layout, version,
-        ' database name, user or password would be read as a placeholder by that second Format
-        ' call.
+        ' String.Format per key as InvID, output file and hash. Braces in the layout, version,
+        ' database name, user or password are doubled so that second Format call keeps them
+        ' literal.
         Dim lComParams As String = ComParamsBuild()
         For Each lKey As FKey In mKeyList
           lKey.Tag = GetImage(lKey.InvID, lComParams)
@@ -714,10 +717,10 @@ Public Class GeODinObject
               lMappingSR = lKey.Project(mQry.SpatialReference, mMap.SpatialReference)
             Next
           Else
-            ' Both references must be projected coordinate systems, otherwise the cast throws and
-            ' the empty Catch below ends the run silently.
-            Dim lTargetPCS As IProjectedCoordinateSystem5 = DirectCast(mMap.SpatialReference, IProjectedCoordinateSystem5)
-            Dim lSourcePCS As IProjectedCoordinateSystem5 = DirectCast(mQry.SpatialReference, IProjectedCoordinateSystem5)
+            ' Both references are read as projected coordinate systems; either is Nothing when the
+            ' system is geographic.
+            Dim lTargetPCS As IProjectedCoordinateSystem5 = TryCast(mMap.SpatialReference, IProjectedCoordinateSystem5)
+            Dim lSourcePCS As IProjectedCoordinateSystem5 = TryCast(mQry.SpatialReference, IProjectedCoordinateSystem5)
             Dim lTransSR As ISpatialReference3
             Dim lOrgnlSR As ISpatialReference3
 
@@ -739,6 +742,14 @@ Public Class GeODinObject
 
       Catch ex As Exception
 
+        If lGrphcLyr IsNot Nothing Then
+          lCmpGrpLyr.DeleteLayer(LyrName)
+        End If
+
+        If ex.Message <> "Exception Occured" Then
+          MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, gGeODin.GetResTitle(, Text))
+        End If
+
       End Try
 
       Execute = 0
@@ -757,7 +768,7 @@ Public Class GeODinObject
       ' The trailing "{1}" argument is not referenced by this format string. OutFileName and
       ' ArcGeODin below pass "{1}" and "{2}" as arguments so the braces survive into the template.
       lScript &= String.Format("{0}EXECUTE={1}{0}LAYOUT={2}{0}PageNumber={3}{0}Scale={4}{0}VersionName={5}", _
-                               vbCrLf, lExecute, Layout, ParamGlxPageNo, ParamGlxScale, ParamGlxVersion, "{1}")
+                               vbCrLf, lExecute, EscBraces(Layout), ParamGlxPageNo, ParamGlxScale, EscBraces(ParamGlxVersion), "{1}")
 
       lScript += IIf(mTmpDir = "", "", _
                      String.Format("{0}OutFileName={1}", vbCrLf, "{1}"))
@@ -765,7 +776,7 @@ Public Class GeODinObject
       lScript &= String.Format("{0}ArcGeODin={1}", vbCrLf, "{2}")
 
       lScript &= String.Format("{0}[Database]{0}Name={1}{0}Username={2}{0}Password={3}", _
-                               vbCrLf, mQry.Database.Name, mQry.Database.AppUsr, mQry.Database.AppPwd)
+                               vbCrLf, EscBraces(mQry.Database.Name), EscBraces(mQry.Database.AppUsr), EscBraces(mQry.Database.AppPwd))
 
       lScript &= String.Format("{0}[Objects]{0}ObjectID1={1}", vbCrLf, "{0}")
 
@@ -774,6 +785,10 @@ Public Class GeODinObject
 
       ComParamsBuild = lScript
 
+    End Function
+
+    Private Function EscBraces(ByVal aText As String) As String
+      Return Replace(Replace(aText, "{", "{{"), "}", "}}")
     End Function
 
     Private Function GetParams() As String
@@ -1239,8 +1254,8 @@ Public Class GeODinObject
 
     ' Timeout in seconds from HKCU\Software\GeODin-System\Extension\ArcGeODin, default 100. A
     ' non-numeric value makes CInt throw.
-    _ComTimeOut = CInt(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\GeODin-System\Extension\ArcGeODin",
-                                                    "TimeOut", mcComTimeOut))
+    _ComTimeOut = CInt(If(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\GeODin-System\Extension\ArcGeODin",
+                                                    "TimeOut", mcComTimeOut), mcComTimeOut))
     _Method = enumMethod.Keine
 
     Call ComObjectReset()
@@ -1295,6 +1310,7 @@ Public Class GeODinObject
       ElseIf lRegSubKey.GetValue(lConRKey) Is Nothing Then
         gGeODin.Log.Warning(String.Format("Missing HKEY_CURRENT_USER\{0}({1})!", mcObjectHKey, lConRKey))
         RegHandle = -1
+        lRegSubKey.Close()
       Else
         RegHandle = CType(lRegSubKey.GetValue(lConRKey), Int64)
         lRegSubKey.Close()
@@ -1749,9 +1765,9 @@ Public Class GeODinObject
 
       ElseIf RegHandle > 0 Then
 
-        ' RegRootDir is lower-cased but gGeODin.RootDir is not, so the two match only when
-        ' gGeODin.RootDir is already lower case. An empty RootDir accepts any running instance.
-        If RegRootDir.ToLower = gGeODin.RootDir Or gGeODin.RootDir = "" Then
+        ' RegRootDir and gGeODin.RootDir are both lower-cased, so the match ignores case. An
+        ' empty RootDir accepts any running instance.
+        If RegRootDir.ToLower = LCase(gGeODin.RootDir) Or gGeODin.RootDir = "" Then
 
           lDlgResult = DialogResult.OK
 
@@ -2212,5 +2228,6 @@ Public Class GeODinObject
 
   Private Declare Function GetForegroundWindow Lib "User32" () As IntPtr
   Private Declare Function SetForegroundWindow Lib "User32" (ByVal hWnd As IntPtr) As Boolean
+  Private Declare Function DestroyIcon Lib "User32" (ByVal hIcon As IntPtr) As Boolean
 
 End Class

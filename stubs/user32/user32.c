@@ -1,7 +1,8 @@
 /* Stand-in for the Windows window system (user32.dll), as far as the plug-in 001 calls it.
  * GetForegroundWindow / SetForegroundWindow keep the handle last brought to the front;
  * GetAsyncKeyState reads the keyboard of the X display (libX11, loaded on the first call) for
- * the Shift, Ctrl and Alt keys and reports them up when there is no display. */
+ * the Shift, Ctrl and Alt keys and reports them up when there is no display. DestroyIcon frees
+ * an icon handle from Bitmap.GetHicon, which under Mono is a libgdiplus image. */
 #include <dlfcn.h>
 #include <stdint.h>
 
@@ -48,4 +49,17 @@ short GetAsyncKeyState(int vKey)
             return (short)0x8000;
     }
     return 0;
+}
+
+typedef int (*dispose_image)(void *);
+
+int DestroyIcon(void *hIcon)
+{
+    static dispose_image dispose;
+
+    if (!dispose) {
+        void *gdiplus = dlopen("libgdiplus.so.0", RTLD_NOW);
+        dispose = gdiplus ? (dispose_image)dlsym(gdiplus, "GdipDisposeImage") : 0;
+    }
+    return hIcon && dispose && dispose(hIcon) == 0;
 }
