@@ -347,7 +347,7 @@ Partial Public Class GeODinQuery
         Public ReadOnly Property Name() As String
             Get
                 ' Missing parts show placeholders, for example "Map1::<¿Layer?>".
-                Return String.Format("{0}::{1}", IIf(_Map Is Nothing, "<¿Map?>", _Map.Name), IIf(_Lyr Is Nothing, "<¿Layer?>", _Lyr.Name))
+                Return String.Format("{0}::{1}", If(_Map Is Nothing, "<¿Map?>", _Map.Name), If(_Lyr Is Nothing, "<¿Layer?>", _Lyr.Name))
             End Get
         End Property
 
@@ -856,6 +856,7 @@ Partial Public Class GeODinQuery
         Dim newState = aState And EnumState.toSet
         If (newState And EnumState.atMXD) AndAlso (_State And EnumState.atMXD) = 0 Then
             SetQryID(EnumState.atMXD)
+            Me._State = Me._State Or newState
             SetDirty()
         End If
         Me._State = Me._State Or newState
@@ -924,6 +925,7 @@ Partial Public Class GeODinQuery
 
 #Region " Query - FeatureClass helper"
     Private _aoFClass As ESRI.ArcGIS.Geodatabase.IFeatureClass
+    Private _FClassUpdateFailed As Boolean
 
 
     ''' <summary>
@@ -1258,6 +1260,9 @@ Partial Public Class GeODinQuery
         ' The field checker may adjust names or types for the target workspace. Only its validated
         ' fields are added.
         aoFieldChecker.Validate(aoFields, aoEnumFieldError, aoValidatedFields)
+        For iFld = 0 To aoFields.FieldCount - 1
+            _ValidatedFldNames(aoFields.Field(iFld).Name) = aoValidatedFields.Field(iFld).Name
+        Next
 
         Dim aoClass As ESRI.ArcGIS.Geodatabase.IClass = _aoFClass
         Try
@@ -1318,6 +1323,7 @@ Partial Public Class GeODinQuery
         Dim aCounterAll As Long = 0
         Dim aCounterMov As Long = 0
         Dim aFc As ESRI.ArcGIS.Geodatabase.IFeatureCursor = Nothing
+        _FClassUpdateFailed = False
         Try
             ' Without a class there is nothing to empty, so a full rebuild is forced.
             aOptionFClassAlter = aOptionFClassAlter Or _aoFClass Is Nothing
@@ -1402,6 +1408,7 @@ Partial Public Class GeODinQuery
             End If
         Catch ex As Exception
             Dim pName = System.Reflection.MethodBase.GetCurrentMethod.Name
+            _FClassUpdateFailed = True
             gGeODin.Log.Message = String.Format(gGeODin.GetResTerm("dlgMsg_Com_CriticalError"), vbCrLf, System.Reflection.MethodBase.GetCurrentMethod.Name)
             gGeODin.Log.Message = String.Format(gGeODin.GetResTerm("dlgMsg_Qry_CriticalError"), vbCrLf, gGeODin.Log.Message, Me.QryDesc.ToString, Me.Name)
             gGeODin.Log.Critical(gGeODin.Log.Message, ex.Message, ex.StackTrace)
@@ -1426,6 +1433,7 @@ Partial Public Class GeODinQuery
         If Not _aoFClass Is Nothing Then
             FClassHide()
             FClassUpdate()
+            If _FClassUpdateFailed Then Throw New ApplicationException(String.Format("Spatial Reference of Query {0} could not be altered", Me.Name))
             If TypeOf Me.SpatialReference Is IUnknownCoordinateSystem Then
                 MsgBox("UnknownCoordinateSystem", MsgBoxStyle.Exclamation, gGeODin.GetResTitle("", "Add FeatureLayer"))
             End If
@@ -1434,7 +1442,7 @@ Partial Public Class GeODinQuery
                 ' Layers were detached by FClassHide and are reattached here to the rebuilt class.
                 maplyrref.FeatureLayer.FeatureClass = _aoFClass
                 maplyrref.Layer.SpatialReference = Me.SpatialReference
-                If (MapRefr Is Nothing) OrElse MapRefr Is maplyrref.Map Then
+                If (MapRefr Is Nothing) OrElse Not MapRefr Is maplyrref.Map Then
                     Fg.ArcObjectsLib.CheckGeoTransformation(maplyrref.Map, maplyrref.Layer)
                     MapRefr = maplyrref.Map
                 End If
@@ -1454,6 +1462,10 @@ Partial Public Class GeODinQuery
         ' The first call ensures a class exists, and the second empties it and strips its fields.
         FClassCreate()
         FClassCreate()
+        ' The stripped class is dropped so the class below is created with the query columns.
+        Dim oOldDataset As ESRI.ArcGIS.Geodatabase.IDataset = _aoFClass
+        oOldDataset.Delete()
+        _aoFClass = Nothing
         Dim oField As ESRI.ArcGIS.Geodatabase.IField
         Dim oFields As ESRI.ArcGIS.Geodatabase.IFields
         Dim oFieldsEdit As ESRI.ArcGIS.Geodatabase.IFieldsEdit
