@@ -45,8 +45,10 @@ Public Class GeODinSqlQueryBuilder
     End Sub
 
     Private Sub GeODinSqlQueryBuilder_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        CtrQueryBuilder.SyntaxProvider.Dispose()
-        CtrQueryBuilder.MetadataProvider.Connection.Dispose()
+        If CtrQueryBuilder.SyntaxProvider IsNot Nothing Then CtrQueryBuilder.SyntaxProvider.Dispose()
+        If CtrQueryBuilder.MetadataProvider IsNot Nothing AndAlso CtrQueryBuilder.MetadataProvider.Connection IsNot Nothing Then
+            CtrQueryBuilder.MetadataProvider.Connection.Dispose()
+        End If
     End Sub
 
     Private Sub GeODinSqlQueryBuilder_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
@@ -127,7 +129,8 @@ Public Class GeODinSqlQueryBuilder
             End Select
 
         Catch ex As Exception
-
+            Dim sMsg As String = "Fehlermeldung: " + ex.Message + vbCrLf + "Fehlerort: " + ex.StackTrace
+            MsgBox(sMsg, MsgBoxStyle.Critical, "Fehler")
         End Try
 
     End Sub
