@@ -71,6 +71,10 @@ Public NotInheritable Class cmdComToolHotlink
     Private mGdObject As GeODinObject
     Private pMxDoc As IMxDocument
 
+    <DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     Public Sub New()
         m_category = "GeODin"
         m_caption = "Hotlink Tool"
@@ -403,18 +407,26 @@ Public NotInheritable Class cmdComToolHotlink
                 If pFSel.SelectionSet.Count > 1 Then
                     'Open Form_GeODinHotlink
                     Dim pRect As Rectangle = GeODinModule.gGeODin.GetActiveViewRectangle
+                    Dim pBmpHotlink As Bitmap = My.Resources.cmdComToolHotlink_16
+                    Dim hIconHotlink As IntPtr = pBmpHotlink.GetHicon
                     Dim pFormGeODinHotLink As New frmComToolHotlink
-                    With pFormGeODinHotLink
-                        .Text = GeODinModule.gGeODin.GetResTitle("", Caption)
-                        .Icon = Icon.FromHandle(My.Resources.cmdComToolHotlink_16.GetHicon)
-                        .ShowIcon = True
-                        .Tag = pFLayer
-                        ' Places the form at the top-left corner of the active view.
-                        .StartPosition = FormStartPosition.Manual
-                        .Left = pRect.Left
-                        .Top = pRect.Top
-                        .ShowDialog()
-                    End With
+                    Try
+                        With pFormGeODinHotLink
+                            .Text = GeODinModule.gGeODin.GetResTitle("", Caption)
+                            .Icon = Icon.FromHandle(hIconHotlink)
+                            .ShowIcon = True
+                            .Tag = pFLayer
+                            ' Places the form at the top-left corner of the active view.
+                            .StartPosition = FormStartPosition.Manual
+                            .Left = pRect.Left
+                            .Top = pRect.Top
+                            .ShowDialog()
+                        End With
+                    Finally
+                        pFormGeODinHotLink.Dispose()
+                        DestroyIcon(hIconHotlink)
+                        pBmpHotlink.Dispose()
+                    End Try
 
                 End If
                 ' The count is read again after ShowDialog returns, so whatever the form leaves
