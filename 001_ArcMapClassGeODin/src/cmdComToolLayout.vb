@@ -144,7 +144,9 @@ Public NotInheritable Class cmdComToolLayout
             ' AddFileType takes an icon file path, so the resource bitmap is written to the temp
             ' folder on every click, overwriting the previous copy.
             Dim sBmp = System.IO.Path.Combine(System.IO.Path.GetTempPath, "GxFilterFileGeODinLayouts.bmp")
-            My.Resources.cmdComToolLayout_16.Save(sBmp)
+            Using pResBmp As Bitmap = My.Resources.cmdComToolLayout_16
+                pResBmp.Save(sBmp)
+            End Using
             pFileFilter.AddFileType("glo", pObjFilter.Name, sBmp)
 
         End If
