@@ -99,6 +99,7 @@ Public NotInheritable Class cmdXtnInfo
       .StartPosition = FormStartPosition.CenterParent
       ' Modal: the call blocks until the dialog is closed.
       .ShowDialog()
+      .Dispose()
     End With
   End Sub
 
