@@ -66,7 +66,7 @@ Public NotInheritable Class cmdXtnSupport
   ''' The high bit of the returned Short is set while the key is down.
   ''' </summary>
   Declare Function GetAsyncKeyState Lib "user32.dll" _
-                                     (ByVal vKey As Long) As Short
+                                     (ByVal vKey As Integer) As Short
 
 
   Private mApplication As IApplication
@@ -110,7 +110,7 @@ Public NotInheritable Class cmdXtnSupport
     Try
       ' &H8000S is the high bit of the Short result. Any failure of the call counts as Shift not
       ' pressed.
-      isShiftPressing = ((GetAsyncKeyState(enumVirtualKey.SHIFT) And &H8000S) <> 0)
+      isShiftPressing = ((GetAsyncKeyState(CInt(enumVirtualKey.SHIFT)) And &H8000S) <> 0)
     Catch ex As Exception
       isShiftPressing = False
     End Try
