@@ -109,6 +109,8 @@ Public Class frmComToolGetImage
       If iMsgBox = MsgBoxResult.Ok Then
 
          mTool.Layout = txtGloFile.Text
+         mTool.ParamGlxScale = txtGlxScale.Text
+         mTool.ParamGlxPageNo = txtGlxPageNo.Text
          mTool.LyrName = txtLyrName.Text
          mTool.ParamGraSize = txtGraSize.Text
          mTool.ParamGraAnchorPnt = mGraAnchorPnt
