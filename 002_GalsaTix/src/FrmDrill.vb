@@ -141,9 +141,10 @@ Public Class FrmDrill
         ' to the graphics folder, and "/srv/a.jpg" (as paths read under Mono) "/a.jpg".
         newpath = newpath & oldpath.Substring(oldpath.LastIndexOfAny({"\"c, "/"c}))
         Try
-            ' An existing file of the same name is overwritten. A failed copy shows no message.
+            ' An existing file of the same name is overwritten. A failed copy shows a message.
             File.Copy(oldpath, newpath, True)
         Catch e As Exception
+            MessageBox.Show("Dateifehler: " & e.Message)
         End Try
     End Sub
 
