@@ -69,6 +69,7 @@ Public Class FrmGpsSettings
     Private Sub frm_Paint(ByVal Sender As Object, ByVal e As PaintEventArgs) Handles MyBase.Paint
 
         Dim lineGrey As Pen = New Pen(Color.DimGray, 2)
+        lineGrey.Dispose()
     End Sub
 
 End Class
