@@ -342,6 +342,7 @@ Public Class FrmProjekt
     ''' The native call fills these bytes by position, so the field order and sizes must stay as
     ''' declared.
     ''' </summary>
+    <StructLayout(LayoutKind.Sequential)> _
     Public Class SYSTEM_POWER_STATUS_EX
 
 
@@ -349,10 +350,14 @@ Public Class FrmProjekt
         Public BatteryFlag As Byte
         Public BatteryLifePercent As Byte
         Public Reserved1 As Byte
+        Public BatteryLifeTime As UInt32
+        Public BatteryFullLifeTime As UInt32
         Public Reserved2 As Byte
         Public BackupBatteryFlag As Byte
         Public BackupBatteryLifePercent As Byte
         Public Reserved3 As Byte
+        Public BackupBatteryLifeTime As UInt32
+        Public BackupBatteryFullLifeTime As UInt32
 
     End Class
 
