@@ -854,6 +854,7 @@ Public Class FrmSample
     '3 - Scanning the device - Trigger a scan session
 
     Private Sub OnScannerTrigger()
+        Dim oldID As String = Me.txtID.Text
         Try
             ' Calling ScanTrigger triggers the scanner to actually scan a barcode, 
             ' Or initiate a passive RFID scan
@@ -861,6 +862,8 @@ Public Class FrmSample
             Scanner.ScanTrigger()
             ' Catching our exception for error handling
         Catch ex As SocketScannerException
+            Me.txtID.Text = oldID
+            MessageBox.Show(ex.ToString)
         End Try
     End Sub
 
