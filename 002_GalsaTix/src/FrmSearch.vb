@@ -145,10 +145,10 @@ Public Class FrmSearch
 
         m_Form = AForm
         m_Textbox_1 = ATextbox_1
-        Me.lstSearch.SelectedItem = m_Textbox_1.Text
 
         Me.Navigate(1)
         Me.setControls()
+        Me.lstSearch.SelectedItem = m_Textbox_1.Text
 
     End Sub
 
@@ -162,9 +162,9 @@ Public Class FrmSearch
         m_Textbox_1 = ATextbox_1
         m_Textbox_2 = ATextbox_2
 
-        Me.lstSearch.SelectedItem = m_Textbox_1.Text
         Me.Navigate(1)
         Me.setControls()
+        Me.lstSearch.SelectedItem = m_Textbox_1.Text
 
     End Sub 'Init_Form_TWO
 
@@ -319,8 +319,8 @@ Public Class FrmSearch
 
             mMax = Me.lstSearch.Items.Count - 1
 
-            ' Case-sensitive prefix match that starts at index 1 and selects only the first hit.
-            For i As Integer = 1 To mMax
+            ' Case-sensitive prefix match that starts at index 0 and selects only the first hit.
+            For i As Integer = 0 To mMax
                 mItem = CStr(Me.lstSearch.Items(i))
 
                 If mItem.StartsWith(mStr) Then
@@ -427,6 +427,7 @@ Public Class FrmSearch
         '
 
         Dim idx As Integer = Me.lstSearch.SelectedIndex
+        If idx < 0 Then Exit Sub
 
         ' The index is captured first because RemoveAt changes SelectedIndex.
         Me.lstSearch.Items.RemoveAt(Me.lstSearch.SelectedIndex)
