@@ -19,8 +19,8 @@ Public Class clsBackfilling
     End Sub
 
     ''' <summary>
-    ''' An empty snapshot always counts as a change; otherwise the first positional mismatch
-    ''' decides.
+    ''' An empty snapshot always counts as a change; otherwise a count difference or the first
+    ''' positional mismatch decides.
     ''' </summary>
     Public Function IsBackfillingDifferent() As Boolean
         Dim i As Integer
@@ -29,7 +29,11 @@ Public Class clsBackfilling
             tmpRes = True
             Return tmpRes
         End If
-        ' Assumes the snapshot has at least as many items as the row, else indexing it throws.
+        ' A count difference counts as a change; only equal-length lists are compared item by item.
+        If m_backfilling.Count <> m_backfillingcopy.Count Then
+            tmpRes = True
+            Return tmpRes
+        End If
         For i = 0 To m_backfilling.Count - 1
             If (m_backfilling.Item(i) <> m_backfillingcopy.Item(i)) Then
                 tmpRes = True
