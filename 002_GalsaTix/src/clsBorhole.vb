@@ -28,7 +28,10 @@ Public Class clsBorhole
             tmpRes = True
             Return tmpRes
         End If
-        ' The row must not outnumber the snapshot, or Item(i) on the snapshot throws.
+        If m_borhole.Count <> m_borholecopy.Count Then
+            Return True
+        End If
+        ' The row and the snapshot have the same count here, so Item(i) on the snapshot cannot throw.
         For i = 0 To m_borhole.Count - 1
             If (m_borhole.Item(i) <> m_borholecopy.Item(i)) Then
                 tmpRes = True
