@@ -38,10 +38,9 @@ Public Class clsEvents
         m_step = 0
     End Sub
 
-    Public Sub GetRange(ByVal min As Integer, ByVal max As Integer)
+    Public Sub GetRange(ByRef min As Integer, ByRef max As Integer)
         min = m_min
         max = m_max
-        m_step = 0
     End Sub
 
     Public Sub giveStartSring(ByVal AString As String)
