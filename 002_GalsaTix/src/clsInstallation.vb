@@ -25,7 +25,11 @@ Public Class clsInstallation
             tmpRes = True
             Return tmpRes
         End If
-        ' The snapshot needs at least as many entries as the row.
+        ' A snapshot with a different number of entries counts as different.
+        If m_Installation.Count <> m_Installationcopy.Count Then
+            tmpRes = True
+            Return tmpRes
+        End If
         For i = 0 To m_Installation.Count - 1
             If (m_Installation.Item(i) <> m_Installationcopy.Item(i)) Then
                 tmpRes = True
