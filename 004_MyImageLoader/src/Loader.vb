@@ -122,7 +122,7 @@ Public Class Loader
 
     Private Sub FillTreeView(ByVal dirNode As TreeNode)
 
-        ' Only UnauthorizedAccessException is caught here; other IO errors reach the caller.
+        ' Access errors and other IO errors are caught here and shown to the user.
         Try
 
             ' Only a root node whose text is "\" is read as is; any other root text goes through
@@ -159,6 +159,8 @@ Public Class Loader
             End If
         Catch ex As UnauthorizedAccessException
             MessageBox.Show(ex.ToString)
+        Catch ex As IO.IOException
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -203,9 +205,9 @@ Public Class Loader
             ' that file's full path.
             m_FileList.Clear()
             For Each fi In aryFi
-                ' EndsWith is case-sensitive, so ".bmp" does not match "A.BMP". No name ends in
+                ' The name is compared in lower case, so ".bmp" also matches "A.BMP". No name ends in
                 ' "*.*", so with that filter only the next branch adds each file, once.
-                If fi.Name.EndsWith(CStr(cmbFileTyp.SelectedItem)) Then
+                If fi.Name.ToLower().EndsWith(CStr(cmbFileTyp.SelectedItem)) Then
                     lstFiles.Items.Add(fi.Name)
                     m_FileList.Add(fi.FullName)
                 End If
@@ -214,6 +216,10 @@ Public Class Loader
                     m_FileList.Add(fi.FullName)
                 End If
             Next
+        Catch ex As UnauthorizedAccessException
+            MessageBox.Show(ex.Message)
+        Catch ex As IO.IOException
+            MessageBox.Show(ex.Message)
         Catch ex As Exception
 
         End Try
