@@ -84,6 +84,7 @@ Public Class clsBohrung
         ' With no snapshot taken yet, there is nothing to compare against, so the data is treated
         ' as changed.
         If m_generalsCopy.Count = 0 Then Isdifferent = True : Exit Function
+        If m_generals.Count <> m_generalsCopy.Count Then Isdifferent = True : Exit Function
 
         For i = 0 To m_generals.Count - 1
             If m_generals(i) <> m_generalsCopy(i) Then

@@ -19,8 +19,8 @@ Public Class clsLayer
     End Sub
 
     ''' <summary>
-    ''' A missing snapshot counts as changed; otherwise values are compared pairwise until the first
-    ''' mismatch.
+    ''' A missing snapshot counts as changed; otherwise a count difference does, or values are
+    ''' compared pairwise until the first mismatch.
     ''' </summary>
     Public Function IsLayerDifferent() As Boolean
         Dim i As Integer
@@ -29,7 +29,10 @@ Public Class clsLayer
             tmpRes = True
             Return tmpRes
         End If
-        ' The row may not be longer than the snapshot, or indexing the snapshot throws.
+        If m_arrlayer.Count <> m_arrlayercopy.Count Then
+            tmpRes = True
+            Return tmpRes
+        End If
         For i = 0 To m_arrlayer.Count - 1
             If (m_arrlayer.Item(i) <> m_arrlayercopy.Item(i)) Then
                 tmpRes = True

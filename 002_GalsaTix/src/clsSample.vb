@@ -20,8 +20,8 @@ Public Class clsSample
     End Sub
 
     ''' <summary>
-    ''' Without a snapshot this always reports a change; otherwise the first positional mismatch
-    ''' makes it true.
+    ''' Without a snapshot this always reports a change; otherwise a count difference or the first
+    ''' positional mismatch makes it true.
     ''' </summary>
     Public Function IsSampleDifferent() As Boolean
         Dim i As Integer
@@ -30,7 +30,10 @@ Public Class clsSample
             tmpRes = True
             Return tmpRes
         End If
-        ' The snapshot must hold at least as many values as the row.
+        If m_sample.Count <> m_samplecopy.Count Then
+            tmpRes = True
+            Return tmpRes
+        End If
         For i = 0 To m_sample.Count - 1
             If (m_sample.Item(i) <> m_samplecopy.Item(i)) Then
                 tmpRes = True
