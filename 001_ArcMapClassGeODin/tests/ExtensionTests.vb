@@ -99,10 +99,12 @@ Public Class ExtensionTests
 
         ext._GeODinAF = ""
         ext._aoWorkspaceType = GeODinExtension.EnumWorkspaceType.ScratchGDB
+        IO.File.WriteAllText(IO.Path.Combine(folder, "geodin.ini"), String.Join(vbCrLf, "[Systemdatabases]", "DB=Demo (2)", "", "[Demo (2)]", "ADOConnection=Provider=MySqlConnector;Database=geodin"))
         file.Position = 0
         ext.Load(New DocumentStream(file))
 
         Assert.Equal(folder, ext.RootDir)
         Assert.Equal(GeODinExtension.EnumWorkspaceType.FileGDB, ext._aoWorkspaceType)
+        Assert.Contains(ext.Databases, Function(d) d.Name = "Demo (2)")
     End Sub
 End Class

@@ -71,6 +71,11 @@ Public Class DrillingTests
         gen.btnWbOrt.PerformClick()
         search.lstSearch.SelectedItem = place
         search.btnKill.PerformClick()
+        ' With nothing selected, as after killing the first entry, Kill removes nothing.
+        Dim left As Integer = search.lstSearch.Items.Count
+        search.lstSearch.SelectedIndex = -1
+        search.btnKill.PerformClick()
+        Assert.Equal(left, search.lstSearch.Items.Count)
         search.MenuItem3.PerformClick()
         Assert.False(search.BA(1))
         Assert.DoesNotContain(stored, File.ReadAllText(Path.Combine(Program.SysFolder, "Ort.xml")))

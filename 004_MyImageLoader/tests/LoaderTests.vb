@@ -22,9 +22,11 @@ Public Class LoaderTests
         Dim got As String = Nothing
         AddHandler frm.LoadFoto, Sub(f) got = f
         frm.Show()
+        File.WriteAllText(Path.Combine(m_Dir, "D.JPG"), "x")
         SelectFolder(frm.TreeView1, m_Dir)
         frm.cmbFileTyp.SelectedItem = ".jpg"
-        Assert.Equal({"a.jpg"}, frm.lstFiles.Items.Cast(Of String)())
+        Assert.Equal({"D.JPG", "a.jpg"}, frm.lstFiles.Items.Cast(Of String)().OrderBy(Function(n) n, StringComparer.Ordinal))
+        frm.lstFiles.SelectedItem = "a.jpg"
         frm.mnuLoad.PerformClick()
         Assert.Equal(Path.Combine(m_Dir, "a.jpg"), got)
         Assert.False(frm.IsDisposed)
