@@ -110,7 +110,7 @@ Public NotInheritable Class cmdXtnSupport
     Try
       ' &H8000S is the high bit of the Short result. Any failure of the call counts as Shift not
       ' pressed.
-      isShiftPressing = ((GetAsyncKeyState(CInt(enumVirtualKey.SHIFT)) And &H8000S) <> 0)
+      isShiftPressing = ((GetAsyncKeyState(enumVirtualKey.SHIFT) And &H8000S) <> 0)
     Catch ex As Exception
       isShiftPressing = False
     End Try

@@ -19,7 +19,8 @@ Public Class clsBorhole
     End Sub
 
     ''' <summary>
-    ''' True if no snapshot exists; otherwise compares values pairwise until the first difference.
+    ''' True if no snapshot exists or the counts differ; otherwise compares values pairwise until the
+    ''' first difference.
     ''' </summary>
     Public Function IsBorholeDifferent() As Boolean
         Dim i As Integer
