@@ -71,9 +71,7 @@ Public NotInheritable Class cmdComToolHotlink
     Private mGdObject As GeODinObject
     Private pMxDoc As IMxDocument
 
-    <DllImport("user32.dll")> _
-    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
-    End Function
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Public Sub New()
         m_category = "GeODin"
