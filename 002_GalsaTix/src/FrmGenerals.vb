@@ -746,6 +746,11 @@ Public Class FrmGenerals
     End Sub
 #Region "SerialPort"
     Private Sub SerialPortOpen()
+        ' A reading thread still ending after GPS was switched off closes the port first; the
+        ' calls it makes on the form are served meanwhile.
+        Do While ThreadLeseschleife IsNot Nothing AndAlso Not ThreadLeseschleife.Join(50)
+            Application.DoEvents()
+        Loop
         With SerialPort1
             .PortName = m_gpssettings.strPort
             .BaudRate = m_gpssettings.intBaud
@@ -821,6 +826,9 @@ Public Class FrmGenerals
             End While
 
         Catch ex As System.Threading.ThreadAbortException
+        Catch ex As Exception
+            ' The port could not be opened again, for example with the receiver unplugged.
+            Me.Invoke(Fehler)
         End Try
         ' The reading thread, not the UI, owns the port, so it closes it on exit.
         ComPort.Close()

@@ -11,19 +11,24 @@ Public Class GpsTests
     Private ReadOnly m_Saved As String = File.ReadAllText(m_Settings)
     Private ReadOnly m_Clock As String = Path.GetTempFileName()
     Private m_Receiver As Process
+    Private m_Port As String
     Private m_Program As Program
 
     Public Sub Dispose() Implements IDisposable.Dispose
         File.WriteAllText(m_Settings, m_Saved)
         If m_Receiver IsNot Nothing Then m_Receiver.Kill()
+        If m_Port IsNot Nothing Then File.Delete(m_Port)
     End Sub
 
-    ''' <summary>Starts the receiver stand-in for a fix and points SYGPS.xml at its port.</summary>
+    ''' <summary>Starts the receiver stand-in for a fix and points SYGPS.xml at a link to its port,
+    ''' which a test removes to unplug the receiver.</summary>
     Private Sub StartReceiver(ByVal args As String)
         Dim exe As String = Path.Combine(Path.GetDirectoryName(Program.SysFolder), "nmea-gps")
         m_Receiver = Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim port As String = m_Receiver.StandardOutput.ReadLine()
-        File.WriteAllText(m_Settings, m_Saved.Replace("/dev/ttyS0", port))
+        m_Port = Path.Combine(Path.GetTempPath(), "gps" & Guid.NewGuid().ToString("N"))
+        Process.Start(New ProcessStartInfo("ln", "-s " & port & " " & m_Port) With {.UseShellExecute = False}).WaitForExit()
+        File.WriteAllText(m_Settings, m_Saved.Replace("/dev/ttyS0", m_Port))
     End Sub
 
     ''' <summary>Starts the receiver at a time, and the program with the clock stand-in writing to
@@ -76,6 +81,13 @@ Public Class GpsTests
         ' 30 June lies in summer time: GPS time + 2 hours.
         Assert.StartsWith("2026-06-30 11:15:", File.ReadAllText(m_Clock))
 
+        ' Off and on again at once: the port is set up again after the old reading has closed it.
+        gen.mnuGPSOnOff.PerformClick()
+        gen.mnuGPSOnOff.PerformClick()
+        Program.Pump(Function() gen.PgbSat.Value = 8)
+        Assert.Equal(8, gen.PgbSat.Value)
+        Assert.Empty(m_Program.Messages)
+
         gen.mnuGPSOnOff.PerformClick()
         Program.Pump(Function() Not gen.SerialPort1.IsOpen)
         Assert.False(gen.SerialPort1.IsOpen)
@@ -92,8 +104,13 @@ Public Class GpsTests
         gen.btnSystime.PerformClick()
         ' 24 December lies in winter time: GPS time + 1 hour.
         Assert.StartsWith("2026-12-25 00:30:", File.ReadAllLines(m_Clock).Last())
-        gen.mnuGPSOnOff.PerformClick()
-        Program.Pump(Function() Not gen.SerialPort1.IsOpen)
+
+        ' The receiver unplugged: it falls silent and its port goes away, so the reading times out
+        ' and the port cannot be opened again, which is reported.
+        Process.Start(New ProcessStartInfo("kill", "-STOP " & m_Receiver.Id) With {.UseShellExecute = False}).WaitForExit()
+        File.Delete(m_Port)
+        Program.Pump(Function() m_Program.Messages.Count > 0)
+        Assert.Equal({"Fehler beim Öffnen des Ports"}, m_Program.Messages)
         m_Program.Quit()
     End Sub
 End Class
