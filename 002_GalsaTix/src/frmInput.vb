@@ -336,7 +336,9 @@ Public Class FrmInput
 
         Catch ex As Exception
             Message(m_xmlressources.m_I_Row("Msg9"))
-
+            clsGlobals.DrillFolder = activDrill
+            clsGlobals.DrillFile = activFile
+            Exit Sub
         End Try
 
 

@@ -101,6 +101,10 @@ Public Class ProjectTests
         drill.mnuIRename.PerformClick()
         Program.Enter("B1")
         Assert.Single(p.Messages)
+        ' A move the file system refuses (a file holds the name) is reported and not carried on.
+        File.WriteAllText(Path.Combine(folder, "B8"), "")
+        Program.Enter("B8")
+        Assert.Equal(2, p.Messages.Count)
         Program.Enter("B9")
         Assert.True(Directory.Exists(Path.Combine(folder, "B1")))
         Assert.False(Directory.Exists(Path.Combine(folder, "B7")))
