@@ -204,9 +204,9 @@ Public Class Paint
     Private Sub pDraw_MouseMove(ByVal sender As Object, _
        ByVal e As System.Windows.Forms.MouseEventArgs) Handles drawWindow.MouseMove
 
-        ' A new brush on every move picks up the current colour. m_saved = True marks the sketch
-        ' as changed; the save paths reset it to False.
-        Pinsel = New SolidBrush(MyColor)
+        ' A new brush on every move picks up the current colour, for the eraser the background.
+        ' m_saved = True marks the sketch as changed; the save paths reset it to False.
+        Pinsel = New SolidBrush(If(m_Eraser, drawWindow.BackColor, MyColor))
         ' Ungespeicherte Änderung merken, da sich in der Skizze etwas verändert
         m_saved = True
         ' Nur "real" zeichnen, wenn die linke Maustaste initiaL gedrückt wurde!
@@ -221,8 +221,8 @@ Public Class Paint
         Try
             ' Radierer
             If (m_Eraser = True) Then
-                ' The eraser always uses width 5. Its brush colour comes from MyColor, which
-                ' setControls sets to the drawing background while the eraser is active.
+                ' The eraser always uses width 5 and the drawing background, even when a colour
+                ' panel is clicked while it is active.
                 Call ZeichneLinie(g, Pinsel, 5, m_X1, m_Y1, m_X2, m_Y2)
                 m_X1 = m_X2
                 m_Y1 = m_Y2
@@ -255,7 +255,7 @@ Public Class Paint
             ' die Shape-Zeichnungen
             If (m_FillObj = True) Then
                 If (m_FullReckt = True) Then
-                    g.FillRectangle(Pinsel, m_X1, m_Y1, m_X2 - m_X1, m_Y2 - m_Y1)
+                    g.FillRectangle(Pinsel, Math.Min(m_X1, m_X2), Math.Min(m_Y1, m_Y2), Math.Abs(m_X2 - m_X1), Math.Abs(m_Y2 - m_Y1))
                 ElseIf (m_FullCircle = True) Then
                     g.FillEllipse(Pinsel, m_X1, m_Y1, m_X2 - m_X1, m_Y2 - m_Y1)
                 End If
@@ -270,11 +270,11 @@ Public Class Paint
             End If
 
             ' Outlines for rectangles and ellipses are drawn only when activeTool is "Stift". The
-            ' toolbar always pairs these tools with "Stift". Width and height are negative when
-            ' the pointer is above or left of the anchor.
+            ' toolbar always pairs these tools with "Stift". A rectangle spans from the nearer
+            ' corner, so it is drawn whichever way the pointer moves from the anchor.
             If (m_Reckt = True) Then
                 If (Me.activeTool = "Stift") Then
-                    g.DrawRectangle(Stift, m_X1, m_Y1, m_X2 - m_X1, m_Y2 - m_Y1)
+                    g.DrawRectangle(Stift, Math.Min(m_X1, m_X2), Math.Min(m_Y1, m_Y2), Math.Abs(m_X2 - m_X1), Math.Abs(m_Y2 - m_Y1))
                 End If
             End If
 

@@ -57,12 +57,15 @@ Public Class PaintTests
         Raise(p.pGreen, "OnClick", EventArgs.Empty)
         Tool(p, 5)                                     ' rectangle
         Drag(p.drawWindow, 10, 120, 100, 160)
+        Drag(p.drawWindow, 100, 270, 10, 230)                     ' up and to the left
         Tool(p, 4)                                     ' circle
         Drag(p.drawWindow, 10, 170, 100, 210)
         Raise(p.pYellow, "OnClick", EventArgs.Empty)
         Tool(p, 6)                                     ' filled rectangle
         Drag(p.drawWindow, 130, 10, 200, 60)
+        Drag(p.drawWindow, 200, 120, 130, 80)
         Tool(p, 2)                                     ' eraser over the pen line
+        Raise(p.pRed, "OnClick", EventArgs.Empty)      ' a colour picked meanwhile
         Drag(p.drawWindow, 80, 0, 80, 20)
 
         AnswerNameDialog("skizze")
@@ -76,6 +79,8 @@ Public Class PaintTests
         Assert.Equal(back, Pixel(file, 50, 140))
         Assert.Equal(Color.Green.ToArgb(), Pixel(file, 55, 170))
         Assert.Equal(Color.Yellow.ToArgb(), Pixel(file, 165, 35))
+        Assert.Equal(Color.Green.ToArgb(), Pixel(file, 10, 250))
+        Assert.Equal(Color.Yellow.ToArgb(), Pixel(file, 165, 100))
         p.Close()
     End Sub
 
