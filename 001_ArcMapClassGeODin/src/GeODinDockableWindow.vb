@@ -790,6 +790,7 @@ Public Partial Class GeODinDockableWindow
                 aPrjID = ""
             End If
             TSItemQueryLyrUpdateAll.Available = True
+            TSItemQueryLyrUpdateAll.Enabled = True
             ' The group's numeric tag selects the items. Groups 64 and 68 get New and Remove All,
             ' and their bulk layer update counts only XtnQuery queries. All other groups get the
             ' reload item.

@@ -163,6 +163,15 @@ Public Class DatabaseTests
         Dim window As GeODinDockableWindow = UseDatabase(Demo)
         Dim group As TreeNode = OpenProject(window, "RHEIN1").Nodes(2)
         window.TVwDatabases.SelectedNode = group
+        ' The user queries have no layers yet, so their bulk layer update is disabled; the
+        ' location types' one is not.
+        window.ConMenQuery.Show(window, Point.Empty)
+        Assert.False(window.TSItemQueryLyrUpdateAll.Enabled)
+        window.TVwDatabases.SelectedNode = group.Parent.Nodes(0)
+        window.ConMenQuery.Show(window, Point.Empty)
+        Assert.True(window.TSItemQueryLyrUpdateAll.Enabled)
+        window.ConMenQuery.Close()
+        window.TVwDatabases.SelectedNode = group
         window.TSItemQueryNew.PerformClick()
         Dim query As GeODinQuery = CType(window.TVwDatabases.SelectedNode.Tag, GeODinQuery)
         Assert.Equal(GeODinQuery.EnumDesc.XtnQuery, query.QryDesc)
