@@ -183,9 +183,10 @@ Public Class clsWB
 		Dim Row As DataRow
 		Dim wInteger As Integer
 		Dim Table As DataTable
-		' DataSet.Clear removes rows but not tables, so ADs must not already contain a table
-		' named Tabelle. Rows follow m_LongNames, so m_Codes needs at least as many entries.
+		' DataSet.Clear removes rows but not tables, so a table Tabelle from an earlier call is
+		' removed. Rows follow m_LongNames, so m_Codes needs at least as many entries.
 		ADs.Clear()
+		If ADs.Tables.Contains("Tabelle") Then ADs.Tables.Remove("Tabelle")
 		Table = ADs.Tables.Add("Tabelle")
 		Table.Columns.Add("Code")
        Table.Columns.Add("Long")

@@ -138,6 +138,13 @@ Public Class DrillingTests
         Assert.Equal(2, Saved(p, "Layer").Count)
         Assert.StartsWith("0,001,20S,G", Saved(p, "Layer")(0))
         Assert.StartsWith("1,202,50U", Saved(p, "Layer")(1))
+
+        ' A look-up list read twice holds both readings.
+        Dim colours As New clsWB(Nothing, Nothing)
+        colours.initWb(Path.Combine(Program.SysFolder, "SGFARBE.XML"))
+        Dim rows As Integer = colours.GetDataSource().Tables("Tabelle").Rows.Count
+        colours.initWb(Path.Combine(Program.SysFolder, "SGFARBE.XML"))
+        Assert.Equal(2 * rows, colours.GetDataSource().Tables("Tabelle").Rows.Count)
         p.Quit()
     End Sub
 
