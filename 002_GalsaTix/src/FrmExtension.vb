@@ -1263,74 +1263,74 @@ Public Class FrmExtension
     ''' <summary>
     ''' Decimale is set right before BuildFormatString because one m_NumValue serves every field: 2
     ''' for the depths, 1 for txtBLWIDE, txtVFKGVON, txtVFKGBIS and txtELTHICKN. Empty text is left
-    ''' as it is. CDbl throws on text it cannot read as a number.
+    ''' as it is, and so is text that is no number, which CheckDataFromForm reports.
     ''' </summary>
     Private Sub txtBLBEG_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBLBEG.LostFocus
         m_NumValue.Decimale = 2
-        If txtBLBEG.Text.Length > 0 Then
+        If txtBLBEG.Text.Length > 0 AndAlso IsNumeric(txtBLBEG.Text) Then
             txtBLBEG.Text = Format(CDbl(txtBLBEG.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtBLEND_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBLEND.LostFocus
         m_NumValue.Decimale = 2
-        If txtBLEND.Text.Length > 0 Then
+        If txtBLEND.Text.Length > 0 AndAlso IsNumeric(txtBLEND.Text) Then
             txtBLEND.Text = Format(CDbl(txtBLEND.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtBLWIDE_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBLWIDE.LostFocus
         m_NumValue.Decimale = 1
-        If txtBLWIDE.Text.Length > 0 Then
+        If txtBLWIDE.Text.Length > 0 AndAlso IsNumeric(txtBLWIDE.Text) Then
             txtBLWIDE.Text = Format(CDbl(txtBLWIDE.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtVFBEG_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtVFBEG.LostFocus
         m_NumValue.Decimale = 2
-        If txtVFBEG.Text.Length > 0 Then
+        If txtVFBEG.Text.Length > 0 AndAlso IsNumeric(txtVFBEG.Text) Then
             txtVFBEG.Text = Format(CDbl(txtVFBEG.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtVFEND_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtVFEND.LostFocus
         m_NumValue.Decimale = 2
-        If txtVFEND.Text.Length > 0 Then
+        If txtVFEND.Text.Length > 0 AndAlso IsNumeric(txtVFEND.Text) Then
             txtVFEND.Text = Format(CDbl(txtVFEND.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtVFKGVON_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtVFKGVON.LostFocus
         m_NumValue.Decimale = 1
-        If txtVFKGVON.Text.Length > 0 Then
+        If txtVFKGVON.Text.Length > 0 AndAlso IsNumeric(txtVFKGVON.Text) Then
             txtVFKGVON.Text = Format(CDbl(txtVFKGVON.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtVFKGBIS_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtVFKGBIS.LostFocus
         m_NumValue.Decimale = 1
-        If txtVFKGBIS.Text.Length > 0 Then
+        If txtVFKGBIS.Text.Length > 0 AndAlso IsNumeric(txtVFKGBIS.Text) Then
             txtVFKGBIS.Text = Format(CDbl(txtVFKGBIS.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtELBEG_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtELBEG.LostFocus
         m_NumValue.Decimale = 2
-        If txtELBEG.Text.Length > 0 Then
+        If txtELBEG.Text.Length > 0 AndAlso IsNumeric(txtELBEG.Text) Then
             txtELBEG.Text = Format(CDbl(txtELBEG.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtELEND_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtELEND.LostFocus
         m_NumValue.Decimale = 2
-        If txtELEND.Text.Length > 0 Then
+        If txtELEND.Text.Length > 0 AndAlso IsNumeric(txtELEND.Text) Then
             txtELEND.Text = Format(CDbl(txtELEND.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub
 
     Private Sub txtELTHICKN_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtELTHICKN.LostFocus
         m_NumValue.Decimale = 1
-        If txtELTHICKN.Text.Length > 0 Then
+        If txtELTHICKN.Text.Length > 0 AndAlso IsNumeric(txtELTHICKN.Text) Then
             txtELTHICKN.Text = Format(CDbl(txtELTHICKN.Text.Trim()), m_NumValue.BuildFormatString)
         End If
     End Sub

@@ -239,6 +239,10 @@ Public Class DrillingTests
         ext.MenuItem1.PerformClick()
         ext.btnAdd.PerformClick()
         ext.txtBLBEG.Text = "0,00"
+        ' A separator alone is no number: leaving the box keeps it for the check to report.
+        ext.txtBLEND.Text = ","
+        Raise(ext.txtBLEND, "OnLostFocus", EventArgs.Empty)
+        Assert.Equal(",", ext.txtBLEND.Text)
         ext.txtBLEND.Text = "4,00"
         ext.txtBLWIDE.Text = "120"
         Program.Pick(ext.btnBVEF, "Rammkernbohrung")
