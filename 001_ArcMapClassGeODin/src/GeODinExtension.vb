@@ -636,10 +636,11 @@ Partial Public Class GeODinExtension
         Dim lDirInfo As FileInfo = New FileInfo(Assembly.GetExecutingAssembly().Location)
         Dim lBinDir As String = lDirInfo.DirectoryName
         ' Walks up from the assembly folder to the nearest ancestor named bin, in any case;
-        ' C:\x\bin\Release\a.dll gives C:\x\bin. The assembly must sit below such a folder.
-        While Path.GetFileName(lBinDir).ToLower <> "bin".ToLower
+        ' C:\x\bin\Release\a.dll gives C:\x\bin. Without such a folder the assembly folder is used.
+        While lBinDir IsNot Nothing AndAlso Path.GetFileName(lBinDir).ToLower <> "bin".ToLower
             lBinDir = Path.GetDirectoryName(lBinDir)
         End While
+        If lBinDir Is Nothing Then lBinDir = lDirInfo.DirectoryName
         ' The help file name comes from the resources, so it follows _CurrentCulture.
         Return Path.GetFullPath(Path.Combine(lBinDir, GetResTerm("sysHelpFile")))
     End Function

@@ -17,6 +17,21 @@ Public Class ExtensionTests
         Assert.Same(GeODinModule.gGeODin, app.FindExtensionByCLSID(GeODinBase.Item.ExtensionUID))
         Assert.NotNull(GeODinModule.gGeODin.FrmProp)
         Assert.NotNull(GeODinModule.gGeODin.App)
+
+        ' Installed in a folder with no "bin" above it, the extension is made all the same.
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "xtn" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        For Each file As String In IO.Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            IO.File.Copy(file, IO.Path.Combine(folder, IO.Path.GetFileName(file)))
+        Next
+        Dim domain As AppDomain = AppDomain.CreateDomain("installed", Nothing, New AppDomainSetup With {.ApplicationBase = folder})
+        domain.DoCallBack(AddressOf CreateExtension)
+        AppDomain.Unload(domain)
+        IO.Directory.Delete(folder, True)
+    End Sub
+
+    Private Shared Sub CreateExtension()
+        Dim ext As New GeODinExtension
     End Sub
 
     <Fact>
