@@ -1002,7 +1002,8 @@ Partial Public Class GeODinExtension
             End Try
         Next i
 
-        ' Workspace öffnen
+        ' Workspace öffnen; the one held since the last document closed is let go first.
+        CloseWorkspace()
         OpenWorkspace()
 
         ' Datenbanken aus der INI

@@ -109,6 +109,8 @@ Public Class ExtensionTests
         Dim folder As String = ProgramFolder()
         ext._GeODinAF = folder
         ext._aoWorkspaceType = GeODinExtension.EnumWorkspaceType.FileGDB
+        Dim gdb As String = IO.Directory.CreateDirectory(IO.Path.Combine(folder, "map.gdb")).FullName
+        ext._aoWorkspacePath = gdb
         Dim file As New IO.MemoryStream
         ext.Save(New DocumentStream(file), 1)
 
@@ -116,10 +118,13 @@ Public Class ExtensionTests
         ext._aoWorkspaceType = GeODinExtension.EnumWorkspaceType.ScratchGDB
         IO.File.WriteAllText(IO.Path.Combine(folder, "geodin.ini"), String.Join(vbCrLf, "[Systemdatabases]", "DB=Demo (2)", "", "[Demo (2)]", "ADOConnection=Provider=MySqlConnector;Database=geodin"))
         file.Position = 0
+        ' The host closes the last document before it loads the next one.
+        app.MxDocument.Close()
         ext.Load(New DocumentStream(file))
 
         Assert.Equal(folder, ext.RootDir)
         Assert.Equal(GeODinExtension.EnumWorkspaceType.FileGDB, ext._aoWorkspaceType)
+        Assert.Equal(gdb, ext.Workspace.PathName)
         Assert.Contains(ext.Databases, Function(d) d.Name = "Demo (2)")
     End Sub
 End Class
